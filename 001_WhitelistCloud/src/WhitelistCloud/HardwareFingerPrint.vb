@@ -1,0 +1,166 @@
+Imports System.Management
+
+Namespace WhitelistCloud
+Partial Public Class HardwareFingerPrint
+
+    ''' <summary>
+    ''' Stores a given String Value.
+    ''' </summary>
+    Private Shared _value As String = String.Empty
+
+    ''' <summary>
+    ''' This is a Constructor so that this class can be used for a Instance.
+    ''' </summary>
+    Public Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' Call this method to the the Value of this Hardware.
+    ''' </summary>
+    Public Shared Function Value() As String
+        If String.IsNullOrEmpty(_value) Then
+            _value = _
+            GetFingerPrint(ak.pi("", 4) +
+                        GetManagementValue() +
+                        ak.pi("", 3) +
+                        GetMB() +
+                        ak.pi("", 0) +
+                        GetProcessorName() +
+                        ak.pi("", 3) +
+                        GetMachineGuid() +
+                        ak.pi("", 0) +
+                        GetProductID())
+        End If
+        Return _value
+    End Function
+
+    Private Shared Function GetFingerPrint(ByVal buffer As Byte()) As String
+        Dim b1 As Integer
+        Dim b2 As Integer
+        Dim length As Integer
+        Dim hexString As String = String.Empty
+        length = buffer.Length - 1
+        For b1 = 0 To length
+            b2 = CInt(buffer(b1))
+            Dim l1 As Integer = b2 And &HF
+            Dim l2 As Integer = b2 >> 4 And &HF
+
+            If (l2 > 9) Then
+                hexString += (ChrW(l2 - 10 + 65)).ToString()
+            Else
+                hexString += l2.ToString()
+            End If
+
+            If (l1 > 9) Then
+                hexString += (ChrW(l1 - 10 + 65)).ToString()
+            Else
+                hexString += l1.ToString()
+            End If
+
+            If ((b1 + 1) <> buffer.Length AndAlso (b1 + 1) Mod 2 = 0) Then
+                hexString += ak.pi("", 7)
+            End If
+
+        Next b1
+        Return hexString
+    End Function
+
+    Private Shared Function GetManagementValue(ByVal path As String,
+                                       ByVal propertyString As String,
+                                       ByVal [property] As String) As String
+
+        Dim array As String = String.Empty
+
+        Using mc As New System.Management.ManagementClass(path)
+
+            Dim moc As System.Management.ManagementObjectCollection = mc.GetInstances()
+            For Each mo As System.Management.ManagementObject In moc
+                If mo([property]).ToString() = ak.pi("", 0) Then
+                    If array = "" Then
+                        Try
+                            array =
+                                mo(propertyString).ToString()
+                        Catch
+                        End Try
+                    End If
+                End If
+            Next
+
+            Return array
+        End Using
+
+    End Function
+
+    ''' <summary>
+    ''' This Method tries to get the ManagementValue from the Computer.
+    ''' </summary>
+    Private Shared Function GetManagementValue(ByVal path As String,
+                               ByVal [property] As String) As String
+
+        Dim array As String = String.Empty
+
+        Using mc As New ManagementClass(path)
+            Dim moc As ManagementObjectCollection = mc.GetInstances()
+
+            For Each mo As ManagementObject In moc
+                If (array = "") Then
+                    Try
+                        array = String.Format(ak.pi("", 0), mo([property]))
+                    Catch
+                    End Try
+                End If
+            Next
+            Return array
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' This method will collects informations about the Hardware.
+    ''' </summary>
+    Private Shared Function GetManagementValue() As String
+        Dim k As String = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
+        If k = "" Then
+            k = GetManagementValue(ak.pi("", 3), ak.pi("", 1))
+
+            If k = "" Then
+                k = GetManagementValue(ak.pi("", 7), ak.pi("", 6))
+
+                If k = "" Then
+                    k = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
+                End If
+
+                k = k + GetManagementValue(ak.pi("", 5), ak.pi("", 2))
+            End If
+        End If
+
+        Return k
+    End Function
+
+    Private Shared Function GetMB() As String
+        Return (GetManagementValue(ak.pi("", 2), ak.pi("", 4)) +
+                GetManagementValue(ak.pi("", 4), ak.pi("", 6)) +
+                GetManagementValue(ak.pi("", 6), ak.pi("", 4)) +
+                GetManagementValue(ak.pi("", 3), ak.pi("", 8)) +
+                GetManagementValue(ak.pi("", 6), ak.pi("", 7)) +
+                GetManagementValue(ak.pi("", 8), ak.pi("", 7)))
+    End Function
+
+    Private Shared Function GetProcessorName() As String
+
+        Return GetManagementValue(ak.pi("", 5), ak.pi("", 3)) +
+               GetManagementValue(ak.pi("", 2), ak.pi("", 4)) +
+               GetManagementValue(ak.pi("", 0), ak.pi("", 6)) +
+               GetManagementValue(ak.pi("", 4), ak.pi("", 0))
+    End Function
+
+    Private Shared Function GetMachineGuid() As String
+        Return GetManagementValue(ak.pi("", 2), ak.pi("", 8)) +
+          GetManagementValue(ak.pi("", 3), ak.pi("", 0))
+    End Function
+
+    Private Shared Function GetProductID() As String
+        Return GetManagementValue(ak.pi("", 5), ak.pi("", 8), ak.pi("", 0))
+    End Function
+End Class
+End Namespace

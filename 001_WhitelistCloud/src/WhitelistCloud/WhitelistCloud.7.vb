@@ -1,0 +1,281 @@
+Namespace WhitelistCloud
+Partial Public Class WhitelistCloud
+    Inherits Form
+
+    ''' <summary>
+    ''' Adds a new file via drag-and-drop.
+    ''' </summary>
+    ''' <param name="sFileName">Complete path of file to be added.</param>
+    ''' <param name="iListMode">The list the file will be added to.</param>
+    ''' <returns>True if the file was added or its type is not supported. False otherwise.</returns>
+    Private Async Function AddFileFromDragDrop(sFileName As String, iListMode As Integer) As Task(Of Boolean)
+
+        ' variables
+        Dim bResult As Boolean ' result of the operation
+
+        ' process the file in the background
+        bResult = Await Task.Run(Of Boolean)(Function()
+
+                                                 ' verify file type
+                                                 If AppGlobals.IsValidFileType(System.IO.Path.GetExtension(sFileName).ToLower) Then ' file extension is among the supported ones
+
+                                                     ' variables
+                                                     Dim lFileSize As Long = FileLen(sFileName) ' file size
+
+                                                     ' verify file size
+                                                     If lFileSize > 0 AndAlso lFileSize < AppGlobals.MaxFileSize Then ' the file is not empty nor over the version limit
+
+                                                         ' variables
+                                                         Dim sHash As String = Nothing ' file hash
+                                                         Dim sShortName As String = Nothing ' short file name (no path)
+                                                         Dim oOpResult As WhitelistItem = Nothing ' result of the operation
+
+                                                         ' get short filename
+                                                         sShortName = System.IO.Path.GetFileName(sFileName)
+
+                                                         ' get hash
+                                                         sHash = Crypto.GetSHA256(sFileName)
+
+                                                         ' create and add item
+                                                         oOpResult = AddWhitelistItem(New WhitelistItem(Nothing, Nothing, Nothing, Nothing, sShortName, sFileName, sHash, Nothing, CULng(lFileSize), Nothing, Nothing, Nothing, Nothing, Nothing, AppGlobals.DefaultFileStatus, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing), iListMode)
+
+                                                         ' verify result
+                                                         If Not IsNothing(oOpResult) Then ' the file was added successfully
+
+                                                             ' variables
+                                                             Dim sDetails As String = GetItemDetails(oOpResult) ' item details
+
+                                                             ' add the row to the grid
+                                                             BeginInvoke(New MethodInvoker(Sub()
+                                                                                               dgvList.Rows.Add(New Object() {sShortName, sFileName, oOpResult.FileHash, oOpResult.FilePublisher, Math.Round(oOpResult.FileSize / 1048576, 2).ToString("") & "", oOpResult.FileSize, sDetails})
+                                                                                           End Sub))
+
+                                                             bResult = True
+
+                                                         Else ' the file was not added
+
+                                                             bResult = False
+
+                                                         End If
+
+                                                     Else ' invalid file size
+
+                                                         ' show error
+                                                         BeginInvoke(New MethodInvoker(AddressOf ShowFileSizeError))
+
+                                                     End If
+
+                                                 Else ' unsupported file type
+
+                                                     bResult = True
+
+                                                 End If
+
+                                                 ' return status of the file operation
+                                                 Return bResult
+
+                                             End Function)
+
+        ' return result
+        Return bResult
+
+    End Function
+
+    ''' <summary>
+    ''' Imports a file passed to the application into the given list.
+    ''' </summary>
+    ''' <param name="sFilePath">Complete path of file to be added.</param>
+    ''' <param name="iListMode">Selected list.</param>
+    Private Async Function ImportFileFromArgument(sFilePath As String, iListMode As Integer) As Task
+
+        ' variables
+        Dim bResult As Boolean ' result of the operation
+
+        ' verify connection
+        If Utilities.CheckForInternetConnection() Then ' connected
+
+            ' verify file
+            If sFilePath.Equals("") Then
+
+                ' show warning
+                MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Else
+
+                ' show the wait panel
+                pnWait.BringToFront()
+
+                ' set column width
+                dgvList.Columns(0).Width = iColumnWidthDefault
+
+                ' verify visibility
+                If Not Me.Visible Then
+
+                    Me.Opacity = 0
+                    Me.Visible = True
+                    tmFadeIn.Start()
+
+                End If
+
+                ' set current view
+                iCurrentView = 2
+
+                ' show the wait panel
+                ShowWaitPanel()
+
+                Try
+
+                    ' verify file existance
+                    If IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
+
+                Catch ex As Exception
+
+                End Try
+
+                ' hide panel
+                pnWait.SendToBack()
+
+                ' show result
+                ShowImportResult(bResult, True)
+
+            End If
+
+        Else ' not connected
+
+            ' show error label
+            lbError.Text = ""
+            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
+            pnError.BringToFront()
+
+            ' verify visibility
+            If Not Me.Visible Then ShowMainWindow()
+
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Imports the files selected in a file dialog.
+    ''' </summary>
+    Private Async Function ImportFilesFromDialog() As Task
+
+        ' variables
+        Dim iFileCount As Integer ' number of selected files
+        Dim bResult As Boolean ' result of the operation
+
+        Try
+
+            ' verify connection
+            If Utilities.CheckForInternetConnection() Then ' connected
+
+                Using oDialog As New OpenFileDialog
+
+                    ' get last directory
+                    Dim sInitialDir As String = WCSettings.StringItem("")
+
+                    If String.IsNullOrEmpty(sInitialDir) Or Not IO.Directory.Exists(sInitialDir) Then sInitialDir = AppGlobals.DefaultDirectory
+
+                    ' set dialog options
+                    oDialog.Title = ""
+                    oDialog.InitialDirectory = sInitialDir
+                    oDialog.Filter = ""
+                    oDialog.FilterIndex = 2
+                    oDialog.RestoreDirectory = True
+                    oDialog.Multiselect = True
+
+                    ' show dialog
+                    If oDialog.ShowDialog() = DialogResult.Cancel Then
+
+                        Me.Focus()
+
+                    Else
+
+                        ' save directory
+                        WCSettings.StringItem("") = IO.Path.GetDirectoryName(oDialog.FileName)
+
+                        ' get number of files
+                        iFileCount = oDialog.FileNames.Length
+
+                        ' verify number of files
+                        If iFileCount > 15 Then ' too many files
+
+                            ' show error label
+                            lbError.Text = ""
+                            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
+                            pnError.BringToFront()
+
+                        Else
+
+                            If iFileCount <> 1 Then PrepareMultipleImport()
+
+                            ' set current view
+                            iCurrentView = 2
+
+                            ' show the wait panel
+                            ShowWaitPanel()
+
+                            ' set column width
+                            If iFileCount > 11 Then
+                                dgvList.Columns(0).Width = iColumnWidthScroll
+                            Else
+                                dgvList.Columns(0).Width = iColumnWidthDefault
+                            End If
+
+                            ' loop its items
+                            For Each sFile As String In oDialog.FileNames
+
+                                ' verify cancellation
+                                If bCancelImport Then Exit For
+
+                                Try
+
+                                    ' add each file
+                                    If IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
+
+                                Catch ex As Exception
+
+                                End Try
+
+                            Next
+
+                            ' show result
+                            ShowImportResult(bResult, True)
+
+                        End If
+
+                    End If
+
+                End Using
+
+            Else ' not connected
+
+                ' show error label
+                lbError.Text = ""
+                lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
+                pnError.BringToFront()
+
+                ' verify visibility
+                If Not Me.Visible Then ShowMainWindow()
+
+            End If
+
+        Catch ex As Exception
+
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Asks for confirmation to uninstall the application.
+    ''' </summary>
+    Private Async Sub UninstallClick(sender As Object, e As EventArgs)
+
+        Await ConfirmUninstall()
+
+    End Sub
+
+End Class
+
+End Namespace

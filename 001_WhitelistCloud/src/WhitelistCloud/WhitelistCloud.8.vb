@@ -1,0 +1,46 @@
+Namespace WhitelistCloud
+Partial Public Class WhitelistCloud
+    Inherits Form
+
+    Private Async Sub StartBackgroundRefresh()
+        Await RefreshAsync()
+    End Sub
+
+    Private Async Sub RefreshOnMouseClick(sender As Object, e As MouseEventArgs)
+        Await RefreshAsync()
+    End Sub
+
+    Private Async Sub ToggleFirewallButton_Click(sender As Object, e As EventArgs)
+        Try
+            If toggleFirewallButton.Text = "" Then Exit Sub
+            toggleFirewallButton.Text = ""
+
+            If WCSettings.BooleanItem("") Then
+                If firewallStateControl.Text = "" Then
+                    firewallHelper.CheckAddFirewallRule(selectedProgram.FilePath)
+                ElseIf firewallStateControl.Text = "" Then
+                    firewallHelper.CheckRemoveFirewallRule(selectedProgram.FilePath)
+                End If
+            End If
+
+            Await Task.Run(AddressOf BackgroundWork)
+
+            UpdateAfterBackgroundWork()
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+        End Try
+    End Sub
+
+    Private Async Sub RefreshOnClick(sender As Object, e As EventArgs)
+        Await RefreshAsync()
+    End Sub
+
+End Class
+
+Public Structure RECT
+    Public Left As Integer
+    Public Top As Integer
+    Public Right As Integer
+    Public Bottom As Integer
+End Structure
+End Namespace

@@ -1,0 +1,419 @@
+Imports WhitelistCloud.WhitelistCloudService
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports System.Security
+Imports System.ServiceProcess
+
+Imports System.Runtime.InteropServices.Marshal
+
+Namespace WhitelistCloud
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class WhitelistCloud
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents serviceClient As New Global.WhitelistCloud.WhitelistCloudService.WhitelistCloudClient
+
+    Private productVersion As String = Utilities.GetProductVersion()
+    Private interfaceState As Boolean = False
+    Private monitoringState As Boolean = False
+
+    Private pressCount As Integer = 0
+
+    Private serviceOptionEnabled As Boolean = False
+    Private serviceOptionDisabled As Boolean = False
+    Private serviceOptionStarted As Boolean = False
+
+    Private serviceOptionStopped As Boolean = False
+
+    Private columnWidth As Integer
+    Private columnWidthWithScroll As Integer
+    Private viewMode As Integer = 1
+    Private columnIndex As Integer = 0
+
+
+    Private currentWhitelistItem As WhitelistItem
+
+
+    Private userItem As g = New g()
+    Private holdActive As Boolean
+    Private offsetX As Integer
+    Private offsetY As Integer
+
+    Private mouseHold As Stopwatch = New Stopwatch
+
+    Private mouseWait As Boolean = True
+
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents btnExit As System.Windows.Forms.Button
+    Friend WithEvents btnMinimize As System.Windows.Forms.Button
+    Friend WithEvents picLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents pnlTitle As System.Windows.Forms.Panel
+    Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Friend WithEvents TrayIcon As System.Windows.Forms.NotifyIcon
+    Friend WithEvents iconMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents dgvWhitelist As System.Windows.Forms.DataGridView
+    Friend WithEvents bgwScan As System.ComponentModel.BackgroundWorker
+    Friend WithEvents tmrAutoScan As System.Windows.Forms.Timer
+    Friend WithEvents tmrUpdate As System.Windows.Forms.Timer
+    Friend WithEvents pnlInfo As System.Windows.Forms.Panel
+    Friend WithEvents lblComputerName As System.Windows.Forms.Label
+    Friend WithEvents lblFingerprint As System.Windows.Forms.Label
+    Friend WithEvents lblLastScan As System.Windows.Forms.Label
+    Friend WithEvents lblScanTime As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents btnScan As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents pnlWhitelist As System.Windows.Forms.Panel
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents pnlSettings As System.Windows.Forms.Panel
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents btnRemove As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents btnExport As System.Windows.Forms.Button
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents lblScanProgress As System.Windows.Forms.Label
+    Friend WithEvents prgScan As System.Windows.Forms.ProgressBar
+    Friend WithEvents lblStatusTitle As System.Windows.Forms.Label
+    Friend WithEvents lblStatusValue As System.Windows.Forms.Label
+    Friend WithEvents lblStatusInfo As System.Windows.Forms.Label
+    Friend WithEvents lblBanner As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents chkAlwaysOnTop As System.Windows.Forms.CheckBox
+    Friend WithEvents chkScanOnStart As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAutoScan As System.Windows.Forms.CheckBox
+    Friend WithEvents chkProtection As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents cboScanInterval As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents FirewallBtnLabel As System.Windows.Forms.Label
+    Friend WithEvents ColumnStatus As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnMD5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnPath As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnFileName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnFolder As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnChecked As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnModified As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents txtSearch As System.Windows.Forms.TextBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents bgwService As System.ComponentModel.BackgroundWorker
+    Friend WithEvents tSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblControlVersion As System.Windows.Forms.Label
+
+    Public Sub New()
+        jx()
+    End Sub
+
+    Private Sub WhitelistCloud_Load(sender As Object, e As EventArgs) Handles Me.Load
+
+        System.Net.WebRequest.DefaultWebProxy.Credentials = System.Net.CredentialCache.DefaultNetworkCredentials
+
+
+        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
+
+        If WCSettings.BooleanItem(f.dz) = True Then
+            WCSettings.StringItem(f.ea) = System.Environment.MachineName
+
+            WCSettings.StringItem(f.eb) = HardwareFingerPrint.Value()
+
+            lblComputerName.Text = f.t + WCSettings.StringItem(f.t)
+            lblFingerprint.Text = f.t + WCSettings.StringItem(f.x)
+
+
+            Dim workingRectangle As Rectangle = Screen.GetWorkingArea(New Point())
+
+            Me.Location = New Point(workingRectangle.Width - Me.Width, workingRectangle.Height - Me.Height)
+
+
+            jq()
+
+
+            btnScan.Enabled = False
+            btnAdd.Enabled = False
+            btnRemove.Enabled = False
+            btnExport.Enabled = False
+
+            btnScan.ForeColor = ColorTranslator.FromHtml(f.by)
+
+            pnlWhitelist.BringToFront()
+
+            lblScanProgress.Visible = False
+            prgScan.Visible = False
+            lblStatusTitle.Visible = True
+            lblStatusValue.Visible = True
+            lblStatusInfo.Visible = True
+
+
+            pnlSettings.BringToFront()
+
+            txtSearch.Text = Nothing
+
+
+            btnApply.Enabled = False
+
+            serviceOptionDisabled = True
+
+            Call CheckFirewall()
+        Else
+            Me.Left = WCSettings.IntegerItem(ak.pi("", 7))
+            Me.Top = WCSettings.IntegerItem(ak.pi("", 0))
+
+            jt()
+
+            lblLastScan.Text = ak.pi("", 4) + CStr(WCSettings.DateTimeItem(ak.pi("", 0)))
+            lblScanTime.Text = ak.pi("", 4) + CStr(WCSettings.DoubleItem(ak.pi("", 5))) + ak.pi("", 8)
+
+            If WCSettings.StringItem(ak.pi("", 8)).Length > 0 Then
+                lblComputerName.Text = ak.pi("", 7) + WCSettings.StringItem(ak.pi("", 1))
+                lblFingerprint.Text = ak.pi("", 6) + WCSettings.StringItem(ak.pi("", 7))
+                lblComputerName.Visible = True
+                lblFingerprint.Visible = True
+            End If
+
+            pnlWhitelist.BringToFront()
+        End If
+
+        dgvWhitelist.GetType().GetProperty(ak.pi("", 7), System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).SetValue(dgvWhitelist, True, Nothing)
+
+        dgvWhitelist.Columns(0).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+        dgvWhitelist.Columns(4).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+        dgvWhitelist.Columns(6).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+
+        dgvWhitelist.Columns(0).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
+        dgvWhitelist.Columns(4).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 8))
+        dgvWhitelist.Columns(6).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
+
+        columnWidth = dgvWhitelist.Columns(0).Width
+        columnWidthWithScroll = columnWidth - SystemInformation.VerticalScrollBarWidth
+
+        lblBanner.ForeColor = ColorTranslator.FromHtml(ak.pi("", 7))
+        lblBanner.BackColor = ColorTranslator.FromHtml(ak.pi("", 6))
+
+        ju()
+
+        UpdateFirewallStatus()
+
+        TrayIcon.Visible = True
+
+        Try
+
+            Using serviceController As New ServiceController(f.gy)
+                If serviceController.Status = ServiceControllerStatus.Stopped Then
+                    serviceController.Start()
+                    serviceController.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromMinutes(2))
+                End If
+            End Using
+
+
+            serviceClient.UpdateSettings(CStr(WCSettings.BooleanItem(f.fi)) + f.gk + WCSettings.StringItem(f.cm))
+
+            DeveloperLog.LogInfo(f.gl + productVersion + f.gq)
+
+            lblControlVersion.Text = String.Format(f.ie, productVersion)
+
+            Dim commands As String() = System.Environment.GetCommandLineArgs
+
+            If commands.Length > 1 Then
+                LoadFile(commands(1), 1)
+            End If
+
+        Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(f.ip + ex.Message + f.gk + ex.StackTrace + f.gm)
+
+            DeveloperLog.LogError(f.in + ex.Message + f.gx + ex.StackTrace)
+            System.Environment.[Exit](-1)
+        End Try
+
+        If System.IO.File.Exists(f.bj) = False Then
+            If Storage.InitializeWhitelistFileSchema(f.bj) = False Then
+                DeveloperLog.LogInfo(f.ir)
+            End If
+        End If
+
+
+    End Sub
+
+    Private Sub WhitelistCloud_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+
+
+        If WCSettings.BooleanItem(f.fr) = True Then
+
+            jr()
+
+            jv()
+        Else
+            Me.Visible = False
+            jc(True)
+        End If
+
+
+        If chkAlwaysOnTop.Checked = True Then
+            Me.TopMost = True
+        End If
+
+
+        If chkScanOnStart.Checked = True Then
+
+            BackgroundWorkerServiceScanHandler(1)
+        Else
+
+            ji()
+        End If
+
+        If chkAutoScan.Checked = True Then
+
+            tmrAutoScan.Interval = jc(cboScanInterval.Text)
+            tmrAutoScan.Enabled = True
+        End If
+
+        WCSettings.StringItem(f.ea) = System.Environment.MachineName
+
+        WCSettings.StringItem(f.eb) = HardwareFingerPrint.Value()
+        monitoringState = True
+
+    End Sub
+
+
+    Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+
+        If pressCount > 0 Then
+
+            serviceOptionDisabled = True
+        End If
+
+        js()
+    End Sub
+
+    Private Sub WhitelistCloud_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+
+            If bgwScan.IsBusy = True Then
+
+                bgwScan.CancelAsync()
+            End If
+
+
+            serviceClient.UserExited(True)
+
+            Me.TrayIcon.Visible = False
+            Me.TrayIcon.Dispose()
+
+        Catch ex As Exception
+            DeveloperLog.LogError(f.ik + ex.Message + f.gx + ex.StackTrace)
+            System.Environment.[Exit](-1)
+        End Try
+    End Sub
+
+    Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+
+        js()
+    End Sub
+
+
+    Private Sub CheckFirewall()
+        Dim firewallManager As NetFwTypeLib.INetFwMgr
+
+        firewallManager = Activator.CreateInstance(Type.GetTypeFromProgID(f.lf))
+
+        If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
+            Return
+        End If
+
+
+        If MessageBox.Show(f.gp, f.ic, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> System.Windows.Forms.DialogResult.Yes Then
+            Return
+        End If
+
+
+        WCSettings.BooleanItem(f.fj) = False
+
+        chkProtection.Checked = False
+    End Sub
+
+    Private Sub UpdateFirewallStatus()
+        Dim firewallManager As NetFwTypeLib.INetFwMgr
+
+        firewallManager = Activator.CreateInstance(Type.GetTypeFromProgID(f.lf))
+
+        If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
+            FirewallBtnLabel.Text = f.ha
+            FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.cd)
+            Return
+        End If
+
+        FirewallBtnLabel.Text = f.jt
+        FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.ld)
+
+        If WCSettings.BooleanItem(f.fi) = True Then
+
+            If MessageBox.Show(f.gt, f.gx, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = System.Windows.Forms.DialogResult.Yes Then
+
+                serviceClient.EnableWindowsFirewall()
+
+                FirewallBtnLabel.Text = f.ma
+                FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.bv)
+            End If
+
+        End If
+
+
+    End Sub
+
+    Private Sub SortWhitelistGrid()
+
+        If Me.viewMode <> 3 Then
+            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
+            Return
+        End If
+
+
+        If WCSettings.IntegerItem(f.eg) = 0 Then
+            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+        Else
+            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
+        End If
+
+    End Sub
+End Class
+End Namespace
