@@ -10,7 +10,7 @@ namespace WhitelistCloud.WhitelistCloudService
     /// find its endpoint.
     /// </summary>
     [ServiceContractAttribute(ConfigurationName = "WhitelistCloudService.IWhitelistCloud")]
-    public interface IWhitelistCloud
+    public partial interface IWhitelistCloud
     {
         /// <summary>
         /// Parameter names such as Exited, Source and Destination become element names in the
