@@ -15,7 +15,7 @@ Public Class Firewall
                 Return True
             End If
 
-            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwPolicy2")), NetFwTypeLib.INetFwPolicy2)
+            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(CreateObject("HNetCfg.FwPolicy2"), NetFwTypeLib.INetFwPolicy2)
 
             Dim firewallRuleName As String = "Whitelist agent - " & processPath
 
@@ -35,7 +35,7 @@ Public Class Firewall
             Next
 
             If (AgentSettings.FirewallMode = AgentSettings.FirewallModeInbound Or AgentSettings.FirewallMode = AgentSettings.FirewallModeBoth) Then
-                Dim netFwRuleIn As NetFwTypeLib.INetFwRule = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FWRule")), NetFwTypeLib.INetFwRule)
+                Dim netFwRuleIn As NetFwTypeLib.INetFwRule = CType(CreateObject("HNetCfg.FWRule"), NetFwTypeLib.INetFwRule)
                 netFwRuleIn.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN
                 netFwRuleIn.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK
                 netFwRuleIn.Name = firewallRuleName
@@ -50,7 +50,7 @@ Public Class Firewall
 
 
             If (AgentSettings.FirewallMode = AgentSettings.FirewallModeBoth Or AgentSettings.FirewallMode = AgentSettings.FirewallModeOutbound) Then
-                Dim netFwRuleOut As NetFwTypeLib.INetFwRule = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FWRule")), NetFwTypeLib.INetFwRule)
+                Dim netFwRuleOut As NetFwTypeLib.INetFwRule = CType(CreateObject("HNetCfg.FWRule"), NetFwTypeLib.INetFwRule)
                 netFwRuleOut.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT
                 netFwRuleOut.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK
                 netFwRuleOut.Name = firewallRuleName
@@ -73,7 +73,7 @@ Public Class Firewall
 
     Public Shared Function CheckRemoveFirewallRule(ByVal processPath As String) As Boolean
         Try
-            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwPolicy2")), NetFwTypeLib.INetFwPolicy2)
+            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(CreateObject("HNetCfg.FwPolicy2"), NetFwTypeLib.INetFwPolicy2)
 
             Dim firewallRuleName As String = "Whitelist agent - " & processPath
 
@@ -103,7 +103,7 @@ Public Class Firewall
 
     Public Shared Function CleanupFirewallRules() As Boolean
         Try
-            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwPolicy2")), NetFwTypeLib.INetFwPolicy2)
+            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(CreateObject("HNetCfg.FwPolicy2"), NetFwTypeLib.INetFwPolicy2)
 
             Dim firewallRuleName As String = "Whitelist agent - "
 
@@ -132,7 +132,7 @@ Public Class Firewall
 
     Public Shared Function ClearRules() As Boolean
         Try
-            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwPolicy2")), NetFwTypeLib.INetFwPolicy2)
+            Dim netFwPolicy2 As NetFwTypeLib.INetFwPolicy2 = CType(CreateObject("HNetCfg.FwPolicy2"), NetFwTypeLib.INetFwPolicy2)
 
             Dim firewallRuleName As String = "Whitelist"
 

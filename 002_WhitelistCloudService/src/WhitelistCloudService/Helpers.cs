@@ -17,6 +17,29 @@ using System.Management;
 
 class FirewallRules
 {
+	// The service's calls, done by Firewall.vb: with a direction, block the program that way; without one, take its
+	// block rules away (a safe or gone file); with no program, drop the rules of programs that are gone.
+	internal static bool AddFirewallRule(string applicationPath, int direction)
+	{
+		AgentSettings.FirewallMode = direction;
+		return Firewall.CheckAddFirewallRule(applicationPath);
+	}
+
+	internal static bool AddFirewallRule(string applicationPath)
+	{
+		return Firewall.CheckRemoveFirewallRule(applicationPath);
+	}
+
+	internal static bool AddFirewallRule()
+	{
+		return Firewall.CleanupFirewallRules();
+	}
+
+	internal static bool RemoveAllRules()
+	{
+		return Firewall.ClearRules();
+	}
+
 	internal static bool AddBlockRules(string applicationPath, int direction)
 	{
 		NetFwTypeLib.INetFwPolicy2 pol;
@@ -33,7 +56,7 @@ class FirewallRules
 
 			RemoveAppRules(applicationPath);
 
-			pol = (NetFwTypeLib.INetFwPolicy2)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 0)));
+			pol = (NetFwTypeLib.INetFwPolicy2)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 0));
 
 			ruleName = StringLookup.ln("", 5) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
@@ -60,7 +83,7 @@ class FirewallRules
 
 			if (direction == 1 || direction == 3)
 			{
-				NetFwTypeLib.INetFwRule hanInboundRule = (NetFwTypeLib.INetFwRule)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 8)));
+				NetFwTypeLib.INetFwRule hanInboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
 
 				hanInboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN;
 				hanInboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
@@ -76,7 +99,7 @@ class FirewallRules
 
 			if (direction == 2 || direction == 3)
 			{
-				NetFwTypeLib.INetFwRule hanOutboundRule = (NetFwTypeLib.INetFwRule)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 6)));
+				NetFwTypeLib.INetFwRule hanOutboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
 
 				hanOutboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT;
 				hanOutboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
@@ -109,7 +132,7 @@ class FirewallRules
 
 		try
 		{
-			pol = (NetFwTypeLib.INetFwPolicy2)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 2)));
+			pol = (NetFwTypeLib.INetFwPolicy2)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 2));
 
 			ruleName = StringLookup.ln("", 4) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
@@ -152,7 +175,7 @@ class FirewallRules
 
 		try
 		{
-			NetFwTypeLib.INetFwPolicy2 pol = (NetFwTypeLib.INetFwPolicy2)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 8)));
+			NetFwTypeLib.INetFwPolicy2 pol = (NetFwTypeLib.INetFwPolicy2)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
 
 			prefixToMatch = StringLookup.ln("", 8);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
@@ -193,7 +216,7 @@ class FirewallRules
 
 		try
 		{
-			NetFwTypeLib.INetFwPolicy2 pol = (NetFwTypeLib.INetFwPolicy2)Activator.CreateInstance(Type.GetTypeFromProgID(StringLookup.ln("", 0)));
+			NetFwTypeLib.INetFwPolicy2 pol = (NetFwTypeLib.INetFwPolicy2)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 0));
 
 			prefixToMatch = StringLookup.ln("", 2);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
@@ -240,6 +263,31 @@ namespace WhitelistCloudService
 {
 	public class Storage
 	{
+		// The whitelist table, as the client's WhitelistStorage names its columns: both open the same file.
+		public const string ItemTableName = "Whitelist";
+		public const string ItemTableFalsePositiveColumn = "CreationTime";
+		public const string ItemTableValidColumn = "FileValidStatus";
+		public const string ItemTableTrustedColumn = "FileTrustedStatus";
+		public const string ItemTableSafeFileColumn = "FileSafeStatus";
+		public const string ItemTableManualVerdictSafeFileColumn = "FileSafeStatus";
+		public const string ItemTableFileNameColumn = "FileName";
+		public const string ItemTableFilePathColumn = "FilePath";
+		public const string ItemTableFileHashColumn = "FileHash";
+		public const string ItemTablePublisherColumn = "PublisherName";
+		public const string ItemTableFileSizeColumn = "FileSize";
+		public const string ItemTableSmartScreenResultColumn = "SmartScreenResult";
+		public const string ItemTableAlgorithm1ProbabilityColumn = "Algorithm1Probability";
+		public const string ItemTableAlgorithm2ProbabilityColumn = "Algorithm2Probability";
+		public const string ItemTableAlgorithm3ProbabilityColumn = "Algorithm3Probability";
+		public const string ItemTableVoodooAiCompositeColumn = "VoodooAiComposite";
+		public const string ItemTableUserColumn = "User";
+		public const string ItemTableUserManuallyAllowedColumn = "UserManuallyAllowed";
+		public const string ItemTableUserFalsePositiveColumn = "UserFalsePositive";
+		public const string ItemTableMachineIdColumn = "MachineID";
+		public const string ItemTableManualVerdictColumn = "ManualVerdict";
+		public const string ItemTableManualVerdictDateColumn = "ManualVerdictDate";
+		public const string ItemTableMalwareAnalystColumn = "MalwareAnalyst";
+
 		public static bool InitializeWhitelistFileSchema(string whitelistFileFullPath)
 		{
 			return InitFileSchema(whitelistFileFullPath, WhitelistStorage.CreateTable);

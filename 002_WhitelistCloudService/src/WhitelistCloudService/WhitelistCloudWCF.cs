@@ -15,6 +15,7 @@ using System.ServiceModel;
 using System.ServiceProcess;
 using System.Text;
 using System.Threading;
+using WhitelistCloud;
 
 
 namespace WhitelistCloudService
@@ -58,7 +59,7 @@ namespace WhitelistCloudService
             if (IsWindowsFirewallRunning() == false)
                 return;
 
-            INetFwMgr firewallManager = (INetFwMgr)Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwMgr", false));
+            INetFwMgr firewallManager = (INetFwMgr)Microsoft.VisualBasic.Interaction.CreateObject("HNetCfg.FwMgr");
 
             bool firewallEnabled = firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled;
 
@@ -159,105 +160,110 @@ namespace WhitelistCloudService
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
         private void Task1()
         {
-            string processPath = null;
-            string userName = null;
-            string fileHash = null;
-            string processName = null;
-            long fileSize = 0;
-
             Process[] localByName = Process.GetProcesses();
 
             //loop through all processes, regardless of anything
             for (int i = 0; i < localByName.Length; i++)
             {
                 var process = localByName[i];
-
-                try
-                {
-                    processName = process.ProcessName;
-
-                    processPath = SanitizePath(GetExecutablePath(process));
-
-                    if (processName.ToLower() == "system" || processName.ToLower() == "idle")
-                    {
-                        // Skip System and Idle processes from being evaluated
-                        if ((processName.ToLower() == "system" && process.Id == 4) || (processName.ToLower() == "idle" && process.Id == 0))
-                            continue;
-                    }
-                    else if (processPath.StartsWith(@"\device\harddiskvolumeshadowcopy"))
-                        continue; 
-
-                    if (File.Exists(processPath))
-                    {
-                        fileHash = Crypto.GetSHA256(processPath);
-                        userName = GetSignatureInfo(processPath, false);
-                        fileSize = new FileInfo(processPath).Length;
-                    }
-                    else
-                    {
-                        continue;
-                    }
-
-                    bool whitelisted = false;
-
-                    foreach (var item in WhitelistPolicy.Storage.GetAllWhitelistItems().ToList())
-                    {
-                        string p = processName ?? "";
-                        if (p == (item.FileName ?? ""))
-                        {
-                            if ((processPath ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
-                            {
-                                whitelisted = true;
-                            }
-                            else if ((processPath.Substring(1) ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
-                            {
-                                item.FileName = processName;
-                                item.FilePath = processPath;
-                                item.FileHash = fileHash;
-                                whitelisted = true;
-                            }
-                        }
-                        else if (processPath.StartsWith(@"\device\harddiskvolumeshadowcopy"))
-                        {
-                            whitelisted = true;
-                        }
-                    }
-
-                    if (whitelisted == false && !processName.StartsWith(@"\Windows") && 
-                        !processPath.StartsWith(@"\device\harddiskvolumeshadowcopy") && 
-                        !string.IsNullOrEmpty(fileHash) == true && 
-                        this.CheckInternetAccess(3000) && 
-                        WhitelistPolicy.HasBlockedSuffix(Path.GetExtension(processPath).ToLower()) &&
-                        fileSize > 0 && fileSize < WhitelistPolicy.MaxFileSizeBytes)
-                    {
-                        WhitelistItem item = new WhitelistItem(DateTime.Now, 0, 0, 0, processName, processPath, fileHash, userName, (ulong)fileSize, 0, 0.0, 0.0, 0.0, 0.0, WhitelistPolicy.CurrentUserName, 0, 0, 0, 0, default(DateTime), null);
-
-                        try
-                        {
-                            if (!WhitelistPolicy.Storage.DoesWhitelistItemExist(item))
-                            {
-                                bool safeFile = ValidateWhitelistItem(item);
-                                if (WhitelistPolicy.IsEnabled && safeFile == false)
-                                    FirewallRules.AddFirewallRule(item.FilePath, 2);
-                            }
-                        }
-                        finally
-                        {
-                            if (item != null)
-                                ((IDisposable)item).Dispose();
-                        }
-                    }
-                }
-                catch (Exception expn)
-                {
-                    DeveloperLog.LogError("System process issue retrieving path with error: " + expn.Message + " and stack: " + expn.StackTrace + "at path: " + processPath + " with size: " + fileSize.ToString());
-                }
+                EvaluateProcess(() => process.ProcessName, () => GetExecutablePath(process), process.Id);
             }
 
             //whitelist cleanup option
             CleanupWhitelist();
 
             FirewallRules.AddFirewallRule();
+        }
+
+        /// <summary>Evaluates one process as Scan(1) does each running one: blocks it when it is not whitelisted and the cloud finds it unsafe.</summary>
+        internal void EvaluateProcess(Func<string> getProcessName, Func<string> getExecutablePath, int processId)
+        {
+            string processPath = null;
+            string userName = null;
+            string fileHash = null;
+            string processName = null;
+            long fileSize = 0;
+
+            try
+            {
+                processName = getProcessName();
+
+                processPath = SanitizePath(getExecutablePath());
+
+                if (processName.ToLower() == "system" || processName.ToLower() == "idle")
+                {
+                    // Skip System and Idle processes from being evaluated
+                    if ((processName.ToLower() == "system" && processId == 4) || (processName.ToLower() == "idle" && processId == 0))
+                        return;
+                }
+                else if (processPath.StartsWith(@"\device\harddiskvolumeshadowcopy"))
+                    return; 
+
+                if (File.Exists(processPath))
+                {
+                    fileHash = Crypto.GetSHA256(processPath);
+                    userName = GetSignatureInfo(processPath, false);
+                    fileSize = new FileInfo(processPath).Length;
+                }
+                else
+                {
+                    return;
+                }
+
+                bool whitelisted = false;
+
+                foreach (var item in WhitelistPolicy.Storage.GetAllWhitelistItems().ToList())
+                {
+                    string p = processName ?? "";
+                    if (p == (item.FileName ?? ""))
+                    {
+                        if ((processPath ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
+                        {
+                            whitelisted = true;
+                        }
+                        else if ((processPath.Substring(1) ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
+                        {
+                            item.FileName = processName;
+                            item.FilePath = processPath;
+                            item.FileHash = fileHash;
+                            whitelisted = true;
+                        }
+                    }
+                    else if (processPath.StartsWith(@"\device\harddiskvolumeshadowcopy"))
+                    {
+                        whitelisted = true;
+                    }
+                }
+
+                if (whitelisted == false && !processName.StartsWith(@"\Windows") && 
+                    !processPath.StartsWith(@"\device\harddiskvolumeshadowcopy") && 
+                    !string.IsNullOrEmpty(fileHash) == true && 
+                    this.CheckInternetAccess(3000) && 
+                    WhitelistPolicy.HasBlockedSuffix(Path.GetExtension(processPath).ToLower()) &&
+                    fileSize > 0 && fileSize < WhitelistPolicy.MaxFileSizeBytes)
+                {
+                    WhitelistItem item = new WhitelistItem(DateTime.Now, 0, 0, 0, processName, processPath, fileHash, userName, (ulong)fileSize, 0, 0.0, 0.0, 0.0, 0.0, WhitelistPolicy.CurrentUserName, 0, 0, 0, 0, default(DateTime), null);
+
+                    try
+                    {
+                        if (!WhitelistPolicy.Storage.DoesWhitelistItemExist(item))
+                        {
+                            bool safeFile = ValidateWhitelistItem(item);
+                            if (WhitelistPolicy.IsEnabled && safeFile == false)
+                                FirewallRules.AddFirewallRule(item.FilePath, 2);
+                        }
+                    }
+                    finally
+                    {
+                        if (item != null)
+                            ((IDisposable)item).Dispose();
+                    }
+                }
+            }
+            catch (Exception expn)
+            {
+                DeveloperLog.LogError("System process issue retrieving path with error: " + expn.Message + " and stack: " + expn.StackTrace + "at path: " + processPath + " with size: " + fileSize.ToString());
+            }
         }
 
         private void Task2()

@@ -20,7 +20,7 @@ Public Class ProcessWatcher
     ''' 事件处理
     ''' </summary>
     Private Sub _EventArrive(ByVal sender As Object, ByVal e As System.Management.EventArrivedEventArgs)
-        Dim pid As Integer = CInt(e.NewEvent.Properties("ProcessID").Value)
+        Dim pid As Integer = CInt(CType(e.NewEvent.Properties("TargetInstance").Value, ManagementBaseObject).Properties("ProcessID").Value)
 
         Using searcher As ManagementObjectSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_Process WHERE ProcessId =" & CStr(pid))
             Using mo As ManagementObject = searcher.[Get]().Cast(Of ManagementObject)().FirstOrDefault()
