@@ -6,8 +6,11 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 PROJECTS="
 001_WhitelistCloud/src/WhitelistCloudProxy.csproj
+002_WhitelistCloudService/src/WhitelistCloudService.csproj
 "
 TESTS="
+002_WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
+002_WhitelistCloudService/tests/VBTests/VBTests.vbproj
 "
 for p in $PROJECTS $TESTS; do
   dotnet build "$p" -c Release -nologo -v:q -clp:ErrorsOnly
