@@ -21,7 +21,7 @@ Partial Public Class HardwareFingerPrint
     Public Shared Function Value() As String
         If String.IsNullOrEmpty(_value) Then
             _value = _
-            GetFingerPrint(ak.pi("", 4) +
+            GetFingerPrint(System.Text.Encoding.UTF8.GetBytes(ak.pi("", 4) +
                         GetManagementValue() +
                         ak.pi("", 3) +
                         GetMB() +
@@ -30,7 +30,7 @@ Partial Public Class HardwareFingerPrint
                         ak.pi("", 3) +
                         GetMachineGuid() +
                         ak.pi("", 0) +
-                        GetProductID())
+                        GetProductID()))
         End If
         Return _value
     End Function

@@ -349,7 +349,7 @@ namespace WhitelistCloudService
 			command.Parameters.Add(parameterName, DbType.Int64).Value = data;
 		}
 
-		internal static void SetDateTimeTypeCommandParameters(SQLiteCommand command, string parameterName, DateTime data)
+		public static void SetDateTimeTypeCommandParameters(SQLiteCommand command, string parameterName, DateTime data)
 		{
 			command.Parameters.Add(parameterName, DbType.DateTime).Value = data;
 		}
