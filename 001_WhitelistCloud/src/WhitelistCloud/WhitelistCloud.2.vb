@@ -14,7 +14,7 @@ Partial Public Class WhitelistCloud
     Private DatagridviewColumnWidth As Integer
     Private DatagridviewColumnWidthScrollbar As Integer
     Private ActualView As Integer
-    Private Helper As WhitelistHelper
+    Private Helper As New WhitelistHelper
     Private WatchWScanDuration As Stopwatch
 
     Private Function ReadSingleDataByScan(checksum As String, filesize As Long) As WhitelistItem
@@ -71,58 +71,58 @@ Partial Public Class WhitelistCloud
     End Sub
 
     Private Sub BtnControlClose_Click(sender As Object, e As EventArgs)
-        BtnControlClose.Enabled = False
-        BtnControlClose.Text = ""
+        LabelConnectionUsername.Enabled = False
+        LabelConnectionUsername.Text = ""
         ScanCancelPending = True
-        If BackgroundWorkerServiceScan.IsBusy Then
-            BackgroundWorkerServiceScan.CancelAsync()
+        If SearchingWorker.IsBusy Then
+            SearchingWorker.CancelAsync()
         End If
     End Sub
 
     Private Sub SetControlIFBackgroundworkerBusy()
-        ToolStripStatusLabel2.Text = ""
+        LabelWarningText.Text = ""
         If Not WCSettings.BooleanItem("") Then
-            BtnControlClose.Visible = True
+            LabelConnectionUsername.Visible = True
         End If
         DisableDragDrop()
-        ProgressBarScan.Visible = True
-        DataGridView_Whitelist.Rows.Clear()
+        ProgressBar1.Visible = True
+        DataGridViewSearch.Rows.Clear()
     End Sub
 
     Private Sub SetControlIFBackgroundworkerFinished(showScanMessage As Boolean, updateView As Boolean)
         If WatchWScanDuration.IsRunning Then
             WatchWScanDuration.Stop()
         End If
-        LabelLastScan.Text = "" & WCSettings.DateTimeItem("")
+        LabelUpdateLatestVersionTitle.Text = "" & WCSettings.DateTimeItem("")
         WCSettings.DoubleItem("") = Math.Round(WatchWScanDuration.Elapsed.TotalSeconds, 2)
-        LabelScanDuration.Text = "" & WCSettings.DoubleItem("") & ""
+        LabelUpdateProductVersionTitle.Text = "" & WCSettings.DoubleItem("") & ""
         If WCSettings.IntegerItem("") = 0 Then
-            BtnControlClose.Visible = False
-            ToolStripStatusLabel2.Text = ""
+            LabelConnectionUsername.Visible = False
+            LabelWarningText.Text = ""
         Else
-            PnLevel4.SendToBack()
+            PanelConnectionTop.SendToBack()
         End If
-        BtnControlClose.Enabled = True
-        BtnControlClose.Text = ""
+        LabelConnectionUsername.Enabled = True
+        LabelConnectionUsername.Text = ""
         ScanCancelPending = False
         If updateView Then
-            If DataGridView_Whitelist.Rows.Count = 0 Then
+            If DataGridViewSearch.Rows.Count = 0 Then
                 If showScanMessage Then
-                    LabelNoEntries.Text = ""
-                ElseIf LabelNoEntries.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
-                    LabelNoEntries.Text = ""
+                    LabelStop.Text = ""
+                ElseIf LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
+                    LabelStop.Text = ""
                 End If
-                LabelNoEntries.Top = CInt((PanelNoEntries.Height - LabelNoEntries.Height) / 2)
-                PanelNoEntries.BringToFront()
-            ElseIf DataGridView_Whitelist.Rows.Count = 1 Then
+                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                PanelStop.BringToFront()
+            ElseIf DataGridViewSearch.Rows.Count = 1 Then
                 ShowSingleItemView()
             Else
                 ShowScanResultView()
                 RefreshDatagridviewIcons()
             End If
         End If
-        ProgressBarScan.Visible = False
-        ProgressBarScan.Value = 0
+        ProgressBar1.Visible = False
+        ProgressBar1.Value = 0
         LastScannedProgress = 0
         EnableDragDrop()
         If QuitAfterFinish Then
@@ -133,50 +133,50 @@ Partial Public Class WhitelistCloud
         End If
         If WCSettings.BooleanItem("") Then
             SetMenueDefaultStatus()
-            BtnSettingsManagerAll.Enabled = True
-            BtnScanDescriptionHandling.Enabled = True
-            BtnScanDescriptionWhiteList.Enabled = True
-            BtnScanDescriptionCleaning.Enabled = True
-            PnLevel4.SendToBack()
-            PnScanResult.Visible = True
-            BtnControlClose.Visible = True
-            PictureBoxScanning.Visible = False
-            LabelScanning.Visible = False
-            LabelScanFile.Visible = False
-            BtnStartScan.Enabled = True
+            ButtonOptionsInstallService.Enabled = True
+            LabelOptionsUninsallProgress.Enabled = True
+            ButtonInstallService.Enabled = True
+            LabelOptionsServiceStatus.Enabled = True
+            PanelConnectionTop.SendToBack()
+            ButtonConnectionClose.Visible = True
+            LabelConnectionUsername.Visible = True
+            ButtonOpenConnectionFolder.Visible = False
+            LabelConnectionLocalPort.Visible = False
+            LabelConnectionRemotePort.Visible = False
+            ToolStripExit.Enabled = True
             WCSettings.BooleanItem("") = False
         End If
     End Sub
 
     Private Sub EnableDragDrop()
-        PnOverview.AllowDrop = True
-        PnOverview.AllowDrop = True
-        PnHandling.AllowDrop = True
-        DataGridView_Whitelist.AllowDrop = True
-        PnWhiteList.AllowDrop = True
-        PnCleaning.AllowDrop = True
-        PanelNoEntries.AllowDrop = True
+        PanelOptions3.AllowDrop = True
+        PanelOptions3.AllowDrop = True
+        PanelWarning.AllowDrop = True
+        DataGridViewSearch.AllowDrop = True
+        PanelOptions2.AllowDrop = True
+        PanelShowConnection3.AllowDrop = True
+        PanelStop.AllowDrop = True
     End Sub
 
     Private Sub DisableDragDrop()
-        PnOverview.AllowDrop = False
-        PnOverview.AllowDrop = False
-        PnHandling.AllowDrop = False
-        DataGridView_Whitelist.AllowDrop = False
-        PnWhiteList.AllowDrop = False
-        PnCleaning.AllowDrop = False
-        PanelNoEntries.AllowDrop = False
+        PanelOptions3.AllowDrop = False
+        PanelOptions3.AllowDrop = False
+        PanelWarning.AllowDrop = False
+        DataGridViewSearch.AllowDrop = False
+        PanelOptions2.AllowDrop = False
+        PanelShowConnection3.AllowDrop = False
+        PanelStop.AllowDrop = False
     End Sub
 
-    'Try wrapper function to BackgroundWorkerServiceScan.RunWorkerAsync(ScanType)
+    'Try wrapper function to SearchingWorker.RunWorkerAsync(ScanType)
     Public Sub BackgroundWorkerServiceScanHandler(ScanType As Integer)
-        If BackgroundWorkerServiceScan.IsBusy Or LastScannedProgress <> 0 Then
+        If SearchingWorker.IsBusy Or LastScannedProgress <> 0 Then
             Return
         End If
 
         LastScannedProgress = 1
         SetControlIFBackgroundworkerBusy()
-        BackgroundWorkerServiceScan.RunWorkerAsync(ScanType)
+        SearchingWorker.RunWorkerAsync(ScanType)
     End Sub
 
     Private Sub BackgroundWorkerServiceScanStart(sender As Object, e As DoWorkEventArgs)
@@ -189,13 +189,13 @@ Partial Public Class WhitelistCloud
             selectedScanOption = e.Argument
         End If
 
-        Cli.Scan(selectedScanOption)
+        serviceClient.Scan(selectedScanOption)
     End Sub
 
     Private Sub BackgroundWorkerServiceScanFinished(sender As Object, e As RunWorkerCompletedEventArgs)
-        BackgroundWorkerServiceScan.CancelAsync()
+        SearchingWorker.CancelAsync()
         If IsStartScanNow Then
-            If TSMenueItemMenue5ClearLogAfterDeletion.Checked Then
+            If CheckBoxOptionsMinimize.Checked Then
                 FillWhitelistGrid(True)
             Else
                 FillWhitelistGrid(False)
@@ -203,15 +203,15 @@ Partial Public Class WhitelistCloud
             ShowScanResults = True
             IsStartScanNow = False
             ChangeView2()
-            If DataGridView_Whitelist.RowCount = 0 Then
-                PnLevel4.BringToFront()
+            If DataGridViewSearch.RowCount = 0 Then
+                PanelConnectionTop.BringToFront()
             End If
         End If
 
         SetControlIFBackgroundworkerFinished(True, False)
         SetMenueDefaultStatus()
 
-        If Not Visible AndAlso CheckBoxQuitAfterScan.Checked AndAlso WCSettings.IntegerItem("") > 0 Then
+        If Not Visible AndAlso CheckBoxOptionsRunAtBoot.Checked AndAlso WCSettings.IntegerItem("") > 0 Then
             ShowQuitScanResultView()
             If Not Helper.IsBusy() Then
                 CloseWhitelistmanager()
@@ -246,97 +246,97 @@ Partial Public Class WhitelistCloud
 
     Private Sub ChangeView1()
         ActualView = 1
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
-        PnOverview.BringToFront()
-        PnOverview.Focus()
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
+        PanelOptions3.BringToFront()
+        PanelOptions3.Focus()
     End Sub
 
     Private Sub ChangeView2()
         ActualView = 2
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
         SetSearchBoxText("")
         If LastScannedProgress > 0 Then
-            PnWhitelistGrid.Visible = False
-            PnWhitelistGrid.BringToFront()
-            PnWhitelistGrid.Visible = True
-            PnLevel4.Focus()
+            PanelStart.Visible = False
+            PanelStart.BringToFront()
+            PanelStart.Visible = True
+            PanelConnectionTop.Focus()
             Return
         End If
-        PnHandling.BringToFront()
-        PnHandling.Focus()
+        PanelWarning.BringToFront()
+        PanelWarning.Focus()
     End Sub
 
     Private Sub ShowScanResultView()
         ActualView = 2
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
         SetSearchBoxText("")
-        PnWhitelistGrid.BringToFront()
-        DataGridView_Whitelist.Focus()
+        PanelStart.BringToFront()
+        DataGridViewSearch.Focus()
         ShowScanResults = False
     End Sub
 
     Private Sub ShowQuitScanResultView()
         ActualView = 2
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
         SetSearchBoxText("")
         FillWhitelistGrid(True)
-        PnWhitelistGrid.BringToFront()
-        DataGridView_Whitelist.Focus()
+        PanelStart.BringToFront()
+        DataGridViewSearch.Focus()
         ShowScanResults = True
     End Sub
 
     Private Sub ChangeView3()
         ActualView = 3
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
         SetSearchBoxText("")
         FillWhitelistGrid(False)
-        PnWhitelistGrid.BringToFront()
-        DataGridView_Whitelist.Focus()
+        PanelStart.BringToFront()
+        DataGridViewSearch.Focus()
     End Sub
 
     Private Sub ChangeView4()
         ActualView = 4
-        BtnSettingsManagerAll.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionHandling.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionWhiteList.ForeColor = ColorTranslator.FromHtml("")
-        BtnScanDescriptionCleaning.ForeColor = ColorTranslator.FromHtml("")
-        PnCleaning.BringToFront()
-        PnCleaning.Focus()
+        ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsUninsallProgress.ForeColor = ColorTranslator.FromHtml("")
+        ButtonInstallService.ForeColor = ColorTranslator.FromHtml("")
+        LabelOptionsServiceStatus.ForeColor = ColorTranslator.FromHtml("")
+        PanelShowConnection3.BringToFront()
+        PanelShowConnection3.Focus()
     End Sub
 
     Private Sub SetSearchBoxText(text As String)
         If ActualView = 2 Then
-            TextBoxSearch.Enabled = False
-            TextBoxSearch.Text = text
-            TextBoxSearch.ForeColor = ColorTranslator.FromHtml("")
-            TextBoxSearch.TextAlign = HorizontalAlignment.Center
+            TextBoxNotes.Enabled = False
+            TextBoxNotes.Text = text
+            TextBoxNotes.ForeColor = ColorTranslator.FromHtml("")
+            TextBoxNotes.TextAlign = HorizontalAlignment.Center
         ElseIf ActualView = 3 Then
-            TextBoxSearch.Enabled = True
-            TextBoxSearch.Text = text
-            TextBoxSearch.ForeColor = Color.Silver
-            TextBoxSearch.TextAlign = HorizontalAlignment.Left
+            TextBoxNotes.Enabled = True
+            TextBoxNotes.Text = text
+            TextBoxNotes.ForeColor = Color.Silver
+            TextBoxNotes.TextAlign = HorizontalAlignment.Left
         End If
     End Sub
 
     Private Sub FillWhitelistGrid(onlyScanResults As Boolean)
         Dim status As String
         Dim addRow As Boolean
-        DataGridView_Whitelist.Rows.Clear()
+        DataGridViewSearch.Rows.Clear()
         For Each item As WhitelistItem In WhitelistDatabase.GetAllWhitelistItems().ToList()
             status = GetWhitelistItemStatus(item)
             addRow = False
@@ -348,19 +348,19 @@ Partial Public Class WhitelistCloud
                 addRow = True
             End If
             If addRow Then
-                DataGridView_Whitelist.Rows.Add(item.FileName, item.FilePath, item.FileHash, item.FilePublisher,
+                DataGridViewSearch.Rows.Add(item.FileName, item.FilePath, item.FileHash, item.FilePublisher,
                                                 Math.Round(item.FileSize / 1048576, 2).ToString("") & "",
                                                 item.FileSize, status)
             End If
         Next
-        If DataGridView_Whitelist.Rows.Count > 11 Then
-            DataGridView_Whitelist.Columns(0).Width = DatagridviewColumnWidthScrollbar
+        If DataGridViewSearch.Rows.Count > 11 Then
+            DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidthScrollbar
         Else
-            DataGridView_Whitelist.Columns(0).Width = DatagridviewColumnWidth
+            DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
         End If
         RefreshDatagridviewIcons()
-        DataGridView_Whitelist.Focus()
-        DataGridView_Whitelist.ClearSelection()
+        DataGridViewSearch.Focus()
+        DataGridViewSearch.ClearSelection()
     End Sub
 End Class
 End Namespace

@@ -33,17 +33,17 @@ Partial Public Class WhitelistCloud
 
 
 
-    Private Sub ld()
-        StatusLabel2.Text = Tx(67) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(70)
+    Private Sub ShowFileSizeError()
+        LabelStop.Text = Tx(67) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(70)
     End Sub
 
     Private Sub le()
-        StatusLabel2.Text = Tx(68) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(63)
+        LabelStop.Text = Tx(68) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(63)
     End Sub
 
-    Private Sub lf()
-        f.bk.UpdateUserFalsePositive(ez)
-        ListView_SelectedIndexChanged(ez)
+    Private Sub BackgroundWork()
+        f.bk.UpdateUserFalsePositive(currentWhitelistItem)
+        ListView_SelectedIndexChanged(currentWhitelistItem)
     End Sub
 
 

@@ -47,7 +47,7 @@ Partial Public Class WhitelistCloud
 
                                                              ' add the row to the grid
                                                              BeginInvoke(New MethodInvoker(Sub()
-                                                                                               dgvList.Rows.Add(New Object() {sShortName, sFileName, oOpResult.FileHash, oOpResult.FilePublisher, Math.Round(oOpResult.FileSize / 1048576, 2).ToString("") & "", oOpResult.FileSize, sDetails})
+                                                                                               DataGridViewSearch.Rows.Add(New Object() {sShortName, sFileName, oOpResult.FileHash, oOpResult.FilePublisher, Math.Round(oOpResult.FileSize / 1048576, 2).ToString("") & "", oOpResult.FileSize, sDetails})
                                                                                            End Sub))
 
                                                              bResult = True
@@ -103,22 +103,22 @@ Partial Public Class WhitelistCloud
             Else
 
                 ' show the wait panel
-                pnWait.BringToFront()
+                PanelShowConnection.BringToFront()
 
                 ' set column width
-                dgvList.Columns(0).Width = iColumnWidthDefault
+                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
 
                 ' verify visibility
                 If Not Me.Visible Then
 
                     Me.Opacity = 0
                     Me.Visible = True
-                    tmFadeIn.Start()
+                    ProgressBarTimer.Start()
 
                 End If
 
                 ' set current view
-                iCurrentView = 2
+                LastScannedProgress = 2
 
                 ' show the wait panel
                 ShowWaitPanel()
@@ -126,14 +126,14 @@ Partial Public Class WhitelistCloud
                 Try
 
                     ' verify file existance
-                    If IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
+                    If System.IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
 
                 Catch ex As Exception
 
                 End Try
 
                 ' hide panel
-                pnWait.SendToBack()
+                PanelShowConnection.SendToBack()
 
                 ' show result
                 ShowImportResult(bResult, True)
@@ -143,9 +143,9 @@ Partial Public Class WhitelistCloud
         Else ' not connected
 
             ' show error label
-            lbError.Text = ""
-            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-            pnError.BringToFront()
+            LabelStop.Text = ""
+            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+            PanelStop.BringToFront()
 
             ' verify visibility
             If Not Me.Visible Then ShowMainWindow()
@@ -173,7 +173,7 @@ Partial Public Class WhitelistCloud
                     ' get last directory
                     Dim sInitialDir As String = WCSettings.StringItem("")
 
-                    If String.IsNullOrEmpty(sInitialDir) Or Not IO.Directory.Exists(sInitialDir) Then sInitialDir = AppGlobals.DefaultDirectory
+                    If String.IsNullOrEmpty(sInitialDir) Or Not System.IO.Directory.Exists(sInitialDir) Then sInitialDir = AppGlobals.DefaultDirectory
 
                     ' set dialog options
                     oDialog.Title = ""
@@ -191,7 +191,7 @@ Partial Public Class WhitelistCloud
                     Else
 
                         ' save directory
-                        WCSettings.StringItem("") = IO.Path.GetDirectoryName(oDialog.FileName)
+                        WCSettings.StringItem("") = System.IO.Path.GetDirectoryName(oDialog.FileName)
 
                         ' get number of files
                         iFileCount = oDialog.FileNames.Length
@@ -200,37 +200,37 @@ Partial Public Class WhitelistCloud
                         If iFileCount > 15 Then ' too many files
 
                             ' show error label
-                            lbError.Text = ""
-                            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-                            pnError.BringToFront()
+                            LabelStop.Text = ""
+                            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                            PanelStop.BringToFront()
 
                         Else
 
                             If iFileCount <> 1 Then PrepareMultipleImport()
 
                             ' set current view
-                            iCurrentView = 2
+                            LastScannedProgress = 2
 
                             ' show the wait panel
                             ShowWaitPanel()
 
                             ' set column width
                             If iFileCount > 11 Then
-                                dgvList.Columns(0).Width = iColumnWidthScroll
+                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidthScrollbar
                             Else
-                                dgvList.Columns(0).Width = iColumnWidthDefault
+                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
                             End If
 
                             ' loop its items
                             For Each sFile As String In oDialog.FileNames
 
                                 ' verify cancellation
-                                If bCancelImport Then Exit For
+                                If ScanCancelPending Then Exit For
 
                                 Try
 
                                     ' add each file
-                                    If IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
+                                    If System.IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
 
                                 Catch ex As Exception
 
@@ -250,9 +250,9 @@ Partial Public Class WhitelistCloud
             Else ' not connected
 
                 ' show error label
-                lbError.Text = ""
-                lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-                pnError.BringToFront()
+                LabelStop.Text = ""
+                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                PanelStop.BringToFront()
 
                 ' verify visibility
                 If Not Me.Visible Then ShowMainWindow()

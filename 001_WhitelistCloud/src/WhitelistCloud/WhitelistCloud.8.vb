@@ -12,14 +12,14 @@ Partial Public Class WhitelistCloud
 
     Private Async Sub ToggleFirewallButton_Click(sender As Object, e As EventArgs)
         Try
-            If toggleFirewallButton.Text = "" Then Exit Sub
-            toggleFirewallButton.Text = ""
+            If ButtonOptions2OK.Text = "" Then Exit Sub
+            ButtonOptions2OK.Text = ""
 
             If WCSettings.BooleanItem("") Then
-                If firewallStateControl.Text = "" Then
-                    firewallHelper.CheckAddFirewallRule(selectedProgram.FilePath)
-                ElseIf firewallStateControl.Text = "" Then
-                    firewallHelper.CheckRemoveFirewallRule(selectedProgram.FilePath)
+                If LabelOptions2Title.Text = "" Then
+                    serviceClient.CheckAddFirewallRule(currentWhitelistItem.FilePath)
+                ElseIf LabelOptions2Title.Text = "" Then
+                    serviceClient.CheckRemoveFirewallRule(currentWhitelistItem.FilePath)
                 End If
             End If
 

@@ -142,7 +142,7 @@ Partial Public Class WhitelistCloud
     Friend WithEvents lblControlVersion As System.Windows.Forms.Label
 
     Public Sub New()
-        jx()
+        InitializeComponent()
     End Sub
 
     Private Sub WhitelistCloud_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -157,8 +157,8 @@ Partial Public Class WhitelistCloud
 
             WCSettings.StringItem(f.eb) = HardwareFingerPrint.Value()
 
-            lblComputerName.Text = f.t + WCSettings.StringItem(f.t)
-            lblFingerprint.Text = f.t + WCSettings.StringItem(f.x)
+            LabelUpdateCoreVersionTitle.Text = f.t + WCSettings.StringItem(f.t)
+            LabelUpdateReleaseDateTitle.Text = f.t + WCSettings.StringItem(f.x)
 
 
             Dim workingRectangle As Rectangle = Screen.GetWorkingArea(New Point())
@@ -166,31 +166,31 @@ Partial Public Class WhitelistCloud
             Me.Location = New Point(workingRectangle.Width - Me.Width, workingRectangle.Height - Me.Height)
 
 
-            jq()
+            ApplyLayout()
 
 
-            btnScan.Enabled = False
-            btnAdd.Enabled = False
-            btnRemove.Enabled = False
-            btnExport.Enabled = False
+            ButtonOptionsInstallService.Enabled = False
+            LabelOptionsUninsallProgress.Enabled = False
+            ButtonInstallService.Enabled = False
+            LabelOptionsServiceStatus.Enabled = False
 
-            btnScan.ForeColor = ColorTranslator.FromHtml(f.by)
+            ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml(f.by)
 
-            pnlWhitelist.BringToFront()
+            PanelOptions3.BringToFront()
 
-            lblScanProgress.Visible = False
-            prgScan.Visible = False
-            lblStatusTitle.Visible = True
-            lblStatusValue.Visible = True
-            lblStatusInfo.Visible = True
-
-
-            pnlSettings.BringToFront()
-
-            txtSearch.Text = Nothing
+            ButtonConnectionClose.Visible = False
+            LabelConnectionUsername.Visible = False
+            ButtonOpenConnectionFolder.Visible = True
+            LabelConnectionLocalPort.Visible = True
+            LabelConnectionRemotePort.Visible = True
 
 
-            btnApply.Enabled = False
+            PanelConnectionTop.BringToFront()
+
+            LabelUpdateUpdateStatus.Text = Nothing
+
+
+            ToolStripExit.Enabled = False
 
             serviceOptionDisabled = True
 
@@ -199,42 +199,42 @@ Partial Public Class WhitelistCloud
             Me.Left = WCSettings.IntegerItem(ak.pi("", 7))
             Me.Top = WCSettings.IntegerItem(ak.pi("", 0))
 
-            jt()
+            LoadStatistics()
 
-            lblLastScan.Text = ak.pi("", 4) + CStr(WCSettings.DateTimeItem(ak.pi("", 0)))
-            lblScanTime.Text = ak.pi("", 4) + CStr(WCSettings.DoubleItem(ak.pi("", 5))) + ak.pi("", 8)
+            LabelUpdateLatestVersionTitle.Text = ak.pi("", 4) + CStr(WCSettings.DateTimeItem(ak.pi("", 0)))
+            LabelUpdateProductVersionTitle.Text = ak.pi("", 4) + CStr(WCSettings.DoubleItem(ak.pi("", 5))) + ak.pi("", 8)
 
             If WCSettings.StringItem(ak.pi("", 8)).Length > 0 Then
-                lblComputerName.Text = ak.pi("", 7) + WCSettings.StringItem(ak.pi("", 1))
-                lblFingerprint.Text = ak.pi("", 6) + WCSettings.StringItem(ak.pi("", 7))
-                lblComputerName.Visible = True
-                lblFingerprint.Visible = True
+                LabelUpdateCoreVersionTitle.Text = ak.pi("", 7) + WCSettings.StringItem(ak.pi("", 1))
+                LabelUpdateReleaseDateTitle.Text = ak.pi("", 6) + WCSettings.StringItem(ak.pi("", 7))
+                LabelUpdateCoreVersionTitle.Visible = True
+                LabelUpdateReleaseDateTitle.Visible = True
             End If
 
-            pnlWhitelist.BringToFront()
+            PanelOptions3.BringToFront()
         End If
 
-        dgvWhitelist.GetType().GetProperty(ak.pi("", 7), System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).SetValue(dgvWhitelist, True, Nothing)
+        DataGridViewSearch.GetType().GetProperty(ak.pi("", 7), System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).SetValue(DataGridViewSearch, True, Nothing)
 
-        dgvWhitelist.Columns(0).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
-        dgvWhitelist.Columns(4).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvWhitelist.Columns(6).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+        DataGridViewSearch.Columns(0).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+        DataGridViewSearch.Columns(4).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+        DataGridViewSearch.Columns(6).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-        dgvWhitelist.Columns(0).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
-        dgvWhitelist.Columns(4).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 8))
-        dgvWhitelist.Columns(6).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
+        DataGridViewSearch.Columns(0).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
+        DataGridViewSearch.Columns(4).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 8))
+        DataGridViewSearch.Columns(6).HeaderCell.Style.ForeColor = ColorTranslator.FromHtml(ak.pi("", 5))
 
-        columnWidth = dgvWhitelist.Columns(0).Width
-        columnWidthWithScroll = columnWidth - SystemInformation.VerticalScrollBarWidth
+        DatagridviewColumnWidth = DataGridViewSearch.Columns(0).Width
+        DatagridviewColumnWidthScrollbar = DatagridviewColumnWidth - SystemInformation.VerticalScrollBarWidth
 
-        lblBanner.ForeColor = ColorTranslator.FromHtml(ak.pi("", 7))
-        lblBanner.BackColor = ColorTranslator.FromHtml(ak.pi("", 6))
+        ContextMenuStrip1.ForeColor = ColorTranslator.FromHtml(ak.pi("", 7))
+        ContextMenuStrip1.BackColor = ColorTranslator.FromHtml(ak.pi("", 6))
 
-        ju()
+        BuildTrayMenu()
 
         UpdateFirewallStatus()
 
-        TrayIcon.Visible = True
+        NotifyIcon1.Visible = True
 
         Try
 
@@ -250,7 +250,7 @@ Partial Public Class WhitelistCloud
 
             DeveloperLog.LogInfo(f.gl + productVersion + f.gq)
 
-            lblControlVersion.Text = String.Format(f.ie, productVersion)
+            ButtonOptionsUninstallService.Text = String.Format(f.ie, productVersion)
 
             Dim commands As String() = System.Environment.GetCommandLineArgs
 
@@ -279,32 +279,32 @@ Partial Public Class WhitelistCloud
 
         If WCSettings.BooleanItem(f.fr) = True Then
 
-            jr()
+            ShowMainWindow()
 
-            jv()
+            StartMonitoring()
         Else
             Me.Visible = False
-            jc(True)
+            SetTrayOnly(True)
         End If
 
 
-        If chkAlwaysOnTop.Checked = True Then
+        If OptionCheckboxAutoStartScan.Checked = True Then
             Me.TopMost = True
         End If
 
 
-        If chkScanOnStart.Checked = True Then
+        If OptionCheckboxStartOnBoot.Checked = True Then
 
             BackgroundWorkerServiceScanHandler(1)
         Else
 
-            ji()
+            ShowDefaultPanel()
         End If
 
-        If chkAutoScan.Checked = True Then
+        If CheckBoxOptionsAutoStart.Checked = True Then
 
-            tmrAutoScan.Interval = jc(cboScanInterval.Text)
-            tmrAutoScan.Enabled = True
+            TimerDebug.Interval = GetIntervalMilliseconds(OptionCheckboxAutoConnect.Text)
+            TimerDebug.Enabled = True
         End If
 
         WCSettings.StringItem(f.ea) = System.Environment.MachineName
@@ -317,27 +317,27 @@ Partial Public Class WhitelistCloud
 
     Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
-        If pressCount > 0 Then
+        If LastScannedProgress > 0 Then
 
             serviceOptionDisabled = True
         End If
 
-        js()
+        ToggleWindow()
     End Sub
 
     Private Sub WhitelistCloud_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
-            If bgwScan.IsBusy = True Then
+            If SearchingWorker.IsBusy = True Then
 
-                bgwScan.CancelAsync()
+                SearchingWorker.CancelAsync()
             End If
 
 
             serviceClient.UserExited(True)
 
-            Me.TrayIcon.Visible = False
-            Me.TrayIcon.Dispose()
+            Me.NotifyIcon1.Visible = False
+            Me.NotifyIcon1.Dispose()
 
         Catch ex As Exception
             DeveloperLog.LogError(f.ik + ex.Message + f.gx + ex.StackTrace)
@@ -347,14 +347,14 @@ Partial Public Class WhitelistCloud
 
     Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
-        js()
+        ToggleWindow()
     End Sub
 
 
     Private Sub CheckFirewall()
         Dim firewallManager As NetFwTypeLib.INetFwMgr
 
-        firewallManager = Activator.CreateInstance(Type.GetTypeFromProgID(f.lf))
+        firewallManager = CreateObject(f.lf)
 
         If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
             Return
@@ -368,22 +368,22 @@ Partial Public Class WhitelistCloud
 
         WCSettings.BooleanItem(f.fj) = False
 
-        chkProtection.Checked = False
+        OptionCheckboxMinimizeToTray.Checked = False
     End Sub
 
     Private Sub UpdateFirewallStatus()
         Dim firewallManager As NetFwTypeLib.INetFwMgr
 
-        firewallManager = Activator.CreateInstance(Type.GetTypeFromProgID(f.lf))
+        firewallManager = CreateObject(f.lf)
 
         If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
-            FirewallBtnLabel.Text = f.ha
-            FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.cd)
+            LabelUpdateLastChecked.Text = f.ha
+            LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.cd)
             Return
         End If
 
-        FirewallBtnLabel.Text = f.jt
-        FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.ld)
+        LabelUpdateLastChecked.Text = f.jt
+        LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.ld)
 
         If WCSettings.BooleanItem(f.fi) = True Then
 
@@ -391,8 +391,8 @@ Partial Public Class WhitelistCloud
 
                 serviceClient.EnableWindowsFirewall()
 
-                FirewallBtnLabel.Text = f.ma
-                FirewallBtnLabel.ForeColor = ColorTranslator.FromHtml(f.bv)
+                LabelUpdateLastChecked.Text = f.ma
+                LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.bv)
             End If
 
         End If
@@ -402,16 +402,16 @@ Partial Public Class WhitelistCloud
 
     Private Sub SortWhitelistGrid()
 
-        If Me.viewMode <> 3 Then
-            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
+        If ActualView <> 3 Then
+            DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
             Return
         End If
 
 
         If WCSettings.IntegerItem(f.eg) = 0 Then
-            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
         Else
-            dgvWhitelist.Sort(Me.dgvWhitelist.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
+            DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
         End If
 
     End Sub
