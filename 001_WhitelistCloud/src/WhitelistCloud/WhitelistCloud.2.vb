@@ -118,7 +118,7 @@ Partial Public Class WhitelistCloud
                 ShowSingleItemView()
             Else
                 ShowScanResultView()
-                RefreshDatagridviewIcons()
+                SortWhitelistGrid()
             End If
         End If
         ProgressBar1.Visible = False
@@ -358,9 +358,87 @@ Partial Public Class WhitelistCloud
         Else
             DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
         End If
-        RefreshDatagridviewIcons()
+        SortWhitelistGrid()
         DataGridViewSearch.Focus()
         DataGridViewSearch.ClearSelection()
+    End Sub
+
+    Private Sub SetMenueDefaultStatus()
+        ButtonOptionsInstallService.ResetForeColor()
+        LabelOptionsUninsallProgress.ResetForeColor()
+        ButtonInstallService.ResetForeColor()
+        LabelOptionsServiceStatus.ResetForeColor()
+    End Sub
+
+    Private Function GetWhitelistItemStatus(item As WhitelistItem) As String
+        If item.ValidFile = 0 Then
+            Return Tx(7)
+        End If
+        Dim status As String = Tx(8)
+        If item.TrustedFile = 0 Or item.SafeFile = 0 Then
+            status = Tx(7)
+        End If
+        If item.UserFalsePositive = 1 Then
+            status = Tx(8)
+        ElseIf item.UserFalsePositive = -1 Then
+            status = Tx(7)
+        End If
+        Return status
+    End Function
+
+    ''' <summary>
+    ''' Shows the only row of the grid in the details panel.
+    ''' </summary>
+    Private Sub ShowSingleItemView()
+        If DataGridViewSearch.RowCount > 0 Then
+            Dim row As DataGridViewRow = DataGridViewSearch.Rows(0)
+            Dim flag As Integer = If(CStr(row.Cells(6).Value) = Tx(7), -1, 1)
+            ListView_SelectedIndexChanged(New WhitelistItem(DateTime.Now, 1, 0, If(flag = -1, 0, 1), CStr(row.Cells(0).Value), CStr(row.Cells(1).Value),
+                                                            CStr(row.Cells(2).Value), CStr(row.Cells(3).Value), CULng(row.Cells(5).Value), -1, -1, -1, -1, -1,
+                                                            WCSettings.StringItem(f.ea), flag, flag, 0, 0, Nothing, Nothing))
+        End If
+        PanelConnectionTop.SendToBack()
+    End Sub
+
+    ''' <summary>
+    ''' Shows an item's details in the details panel; the toggle button appears when the item is in the whitelist.
+    ''' </summary>
+    Private Sub ListView_SelectedIndexChanged(item As WhitelistItem)
+        If InvokeRequired Then
+            Invoke(New Action(Of WhitelistItem)(AddressOf ListView_SelectedIndexChanged), item)
+            Return
+        End If
+        currentWhitelistItem = item
+        CheckboxOptionsLaunchApplication.Text = item.FileName
+        LabelOptionsID.Text = item.FilePath
+        LabelOptionsUsername.Text = item.FileHash
+        TextBoxOptionsPassword.Text = Math.Round(item.FileSize / 1048576, 2).ToString("") & ""
+        LabelOptionsMAC.Text = item.FilePublisher
+        LabelOptions2Title.Text = GetWhitelistItemStatus(item)
+        ButtonOptions2OK.Visible = WhitelistDatabase.DoesWhitelistItemExists(item.FileHash, CLng(item.FileSize))
+        TextBoxOptionsUsername.Visible = False
+        PanelOptions2.BringToFront()
+        PanelOptions2.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Leaves the details panel for the view that was shown before, with the whitelist as it is now.
+    ''' </summary>
+    Private Sub UpdateAfterBackgroundWork()
+        PanelOptions2.SendToBack()
+        TextBoxOptionsUsername.Visible = False
+        If LastScannedProgress > 0 Then
+            Return
+        End If
+        If ActualView = 2 Then
+            If ShowScanResults AndAlso WhitelistDatabase.GetNotSafeItemsCount() > 0 Then
+                FillWhitelistGrid(True)
+            ElseIf ShowScanResults OrElse DataGridViewSearch.RowCount < 2 Then
+                PanelWarning.BringToFront()
+            End If
+        ElseIf ActualView = 3 Then
+            FillWhitelistGrid(False)
+        End If
     End Sub
 End Class
 End Namespace

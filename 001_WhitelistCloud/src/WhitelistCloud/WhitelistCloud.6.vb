@@ -46,6 +46,13 @@ Partial Public Class WhitelistCloud
         ListView_SelectedIndexChanged(currentWhitelistItem)
     End Sub
 
+    ''' <summary>
+    ''' The window's hidden-string accessor: it returns the text it is given, and an index gives none.
+    ''' </summary>
+    Private Function Tx(index As Integer) As String
+        Return String.Empty
+    End Function
+
 
 End Class
 End Namespace

@@ -43,7 +43,7 @@ Partial Public Class WhitelistCloud
                                                          If Not IsNothing(oOpResult) Then ' the file was added successfully
 
                                                              ' variables
-                                                             Dim sDetails As String = GetItemDetails(oOpResult) ' item details
+                                                             Dim sDetails As String = GetWhitelistItemStatus(oOpResult) ' item details
 
                                                              ' add the row to the grid
                                                              BeginInvoke(New MethodInvoker(Sub()
@@ -275,6 +275,91 @@ Partial Public Class WhitelistCloud
         Await ConfirmUninstall()
 
     End Sub
+
+    ''' <summary>
+    ''' Looks up a file's verdict (a Windows system file, or the whitelist database) and keeps it in the local whitelist.
+    ''' </summary>
+    ''' <returns>The item with its verdict, or Nothing when none can be had.</returns>
+    Private Function AddWhitelistItem(item As WhitelistItem, iListMode As Integer) As WhitelistItem
+        Dim oResult As WhitelistItem = Nothing
+        Try
+            If serviceClient.IsValidWindowsSystemFile(item.FilePath) Then
+                oResult = New WhitelistItem(DateTime.Now, 1, 1, 1, item.FileName, item.FilePath, item.FileHash, item.FilePublisher, item.FileSize, -1, -1, -1, -1, -1,
+                                            WCSettings.StringItem(f.ea), 0, 0, 0, 0, Nothing, Nothing)
+            Else
+                Using oStored As WhitelistItem = ReadSingleDataByScan(item.FileHash, CLng(item.FileSize))
+                    If Not IsNothing(oStored) Then
+                        oResult = New WhitelistItem(oStored.TimeStamp, oStored.ValidFile, oStored.TrustedFile, oStored.SafeFile, item.FileName, item.FilePath, oStored.FileHash,
+                                                    oStored.FilePublisher, oStored.FileSize, oStored.SmartScreenResult, oStored.Algorithm1Probability, oStored.Algorithm2Probability,
+                                                    oStored.Algorithm3Probability, oStored.VoodooAiComposite, WCSettings.StringItem(f.ea), item.UserManuallyAllowed,
+                                                    item.UserFalsePositive, oStored.MachineID, oStored.ManualVerdict, oStored.ManualVerdictDate, oStored.MalwareAnalyst)
+                    End If
+                End Using
+            End If
+            If Not IsNothing(oResult) Then WhitelistDatabase.AddWhitelistItem(oResult)
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+            oResult = Nothing
+        End Try
+        Return oResult
+    End Function
+
+    ''' <summary>
+    ''' Clears the grid before several files are imported into it.
+    ''' </summary>
+    Private Sub PrepareMultipleImport()
+        DataGridViewSearch.Rows.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the wait panel while files are imported.
+    ''' </summary>
+    Private Sub ShowWaitPanel()
+        DisableDragDrop()
+        ProgressBar1.Visible = True
+        PanelShowConnection.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Ends an import: shows the imported file, the list of them or, when none was added, the message panel.
+    ''' </summary>
+    Private Sub ShowImportResult(bResult As Boolean, bUpdateView As Boolean)
+        ProgressBar1.Visible = False
+        PanelShowConnection.SendToBack()
+        LastScannedProgress = 0
+        ScanCancelPending = False
+        EnableDragDrop()
+        If bUpdateView Then
+            If DataGridViewSearch.Rows.Count = 0 Then
+                If Not bResult AndAlso LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
+                    LabelStop.Text = ""
+                End If
+                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                PanelStop.BringToFront()
+            ElseIf DataGridViewSearch.Rows.Count = 1 Then
+                ShowSingleItemView()
+            Else
+                ShowScanResultView()
+                SortWhitelistGrid()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Asks for confirmation, then removes the program's firewall rules and its whitelist and closes it.
+    ''' </summary>
+    Private Async Function ConfirmUninstall() As Task
+        If MessageBox.Show("", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes Then
+            Return
+        End If
+        Try
+            Await serviceClient.ClearRulesAsync()
+            Await serviceClient.CleanupWhitelistAsync()
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+        End Try
+        Me.Close()
+    End Function
 
 End Class
 

@@ -35,6 +35,19 @@ Partial Public Class WhitelistCloud
         Await RefreshAsync()
     End Sub
 
+    ''' <summary>
+    ''' Lets the service tidy the whitelist off the UI thread, then shows the current view anew.
+    ''' </summary>
+    Private Async Function RefreshAsync() As Task
+        Try
+            Await Helper.RunAsync(AddressOf serviceClient.CleanupWhitelist)
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+        End Try
+        UpdateFirewallStatus()
+        UpdateAfterBackgroundWork()
+    End Function
+
 End Class
 
 Public Structure RECT

@@ -255,7 +255,7 @@ Partial Public Class WhitelistCloud
             Dim commands As String() = System.Environment.GetCommandLineArgs
 
             If commands.Length > 1 Then
-                LoadFile(commands(1), 1)
+                ImportFileFromArgument(commands(1), 1)
             End If
 
         Catch ex As Exception
@@ -414,6 +414,89 @@ Partial Public Class WhitelistCloud
             DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the window's place on the screen, which the next start restores.
+    ''' </summary>
+    Private Sub ApplyLayout()
+        WCSettings.IntegerItem(ak.pi("", 7)) = Me.Left
+        WCSettings.IntegerItem(ak.pi("", 0)) = Me.Top
+    End Sub
+
+    ''' <summary>
+    ''' Reads the whitelist's count of entries that are not safe into the settings the scan views show.
+    ''' </summary>
+    Private Sub LoadStatistics()
+        WCSettings.IntegerItem("") = f.bk.GetNotSafeItemsCount()
+    End Sub
+
+    Private Sub BuildTrayMenu()
+        NotifyIcon1.Text = Me.Text
+        NotifyIcon1.ContextMenuStrip = ContextMenuStrip1
+    End Sub
+
+    Private Sub ToggleWindow()
+        If Me.Visible Then
+            Me.Visible = False
+            SetTrayOnly(True)
+        Else
+            ShowMainWindow()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the window transparent and lets the fade-in timer bring it up.
+    ''' </summary>
+    Private Sub ShowMainWindow()
+        Me.Opacity = 0
+        Me.Visible = True
+        SetTrayOnly(False)
+        ProgressBarTimer.Start()
+        Me.Activate()
+    End Sub
+
+    Private Sub FadeIn_Tick(sender As Object, e As EventArgs) Handles ProgressBarTimer.Tick
+        If Me.Opacity < 1 Then
+            Me.Opacity += 0.1
+        Else
+            ProgressBarTimer.Stop()
+        End If
+    End Sub
+
+    Private Sub StartMonitoring()
+        monitoringState = True
+    End Sub
+
+    Private Sub SetTrayOnly(trayOnly As Boolean)
+        interfaceState = Not trayOnly
+        NotifyIcon1.Visible = True
+    End Sub
+
+    Private Sub ShowDefaultPanel()
+        ChangeView1()
+    End Sub
+
+    ''' <summary>
+    ''' The auto-scan interval that the interval list's entry stands for (off and never wait longest).
+    ''' </summary>
+    Private Function GetIntervalMilliseconds(text As String) As Integer
+        Select Case OptionCheckboxAutoConnect.Items.IndexOf(text)
+            Case 1
+                Return 3600000
+            Case 2
+                Return 43200000
+            Case 3
+                Return 86400000
+            Case 4
+                Return 604800000
+            Case Else
+                Return Integer.MaxValue
+        End Select
+    End Function
+
+    Private Sub CloseWhitelistmanager()
+        Me.Close()
     End Sub
 End Class
 End Namespace
