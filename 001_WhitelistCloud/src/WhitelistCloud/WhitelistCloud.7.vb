@@ -43,11 +43,11 @@ Partial Public Class WhitelistCloud
                                                          If Not IsNothing(oOpResult) Then ' the file was added successfully
 
                                                              ' variables
-                                                             Dim sDetails As String = GetItemDetails(oOpResult) ' item details
+                                                             Dim sDetails As String = GetWhitelistItemStatus(oOpResult) ' item details
 
                                                              ' add the row to the grid
                                                              BeginInvoke(New MethodInvoker(Sub()
-                                                                                               dgvList.Rows.Add(New Object() {sShortName, sFileName, oOpResult.FileHash, oOpResult.FilePublisher, Math.Round(oOpResult.FileSize / 1048576, 2).ToString("") & "", oOpResult.FileSize, sDetails})
+                                                                                               DataGridViewSearch.Rows.Add(New Object() {sShortName, sFileName, oOpResult.FileHash, oOpResult.FilePublisher, Math.Round(oOpResult.FileSize / 1048576, 2).ToString("") & "", oOpResult.FileSize, sDetails})
                                                                                            End Sub))
 
                                                              bResult = True
@@ -103,22 +103,22 @@ Partial Public Class WhitelistCloud
             Else
 
                 ' show the wait panel
-                pnWait.BringToFront()
+                PanelShowConnection.BringToFront()
 
                 ' set column width
-                dgvList.Columns(0).Width = iColumnWidthDefault
+                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
 
                 ' verify visibility
                 If Not Me.Visible Then
 
                     Me.Opacity = 0
                     Me.Visible = True
-                    tmFadeIn.Start()
+                    ProgressBarTimer.Start()
 
                 End If
 
                 ' set current view
-                iCurrentView = 2
+                LastScannedProgress = 2
 
                 ' show the wait panel
                 ShowWaitPanel()
@@ -126,14 +126,14 @@ Partial Public Class WhitelistCloud
                 Try
 
                     ' verify file existance
-                    If IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
+                    If System.IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
 
                 Catch ex As Exception
 
                 End Try
 
                 ' hide panel
-                pnWait.SendToBack()
+                PanelShowConnection.SendToBack()
 
                 ' show result
                 ShowImportResult(bResult, True)
@@ -143,9 +143,9 @@ Partial Public Class WhitelistCloud
         Else ' not connected
 
             ' show error label
-            lbError.Text = ""
-            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-            pnError.BringToFront()
+            LabelStop.Text = ""
+            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+            PanelStop.BringToFront()
 
             ' verify visibility
             If Not Me.Visible Then ShowMainWindow()
@@ -173,7 +173,7 @@ Partial Public Class WhitelistCloud
                     ' get last directory
                     Dim sInitialDir As String = WCSettings.StringItem("")
 
-                    If String.IsNullOrEmpty(sInitialDir) Or Not IO.Directory.Exists(sInitialDir) Then sInitialDir = AppGlobals.DefaultDirectory
+                    If String.IsNullOrEmpty(sInitialDir) Or Not System.IO.Directory.Exists(sInitialDir) Then sInitialDir = AppGlobals.DefaultDirectory
 
                     ' set dialog options
                     oDialog.Title = ""
@@ -191,7 +191,7 @@ Partial Public Class WhitelistCloud
                     Else
 
                         ' save directory
-                        WCSettings.StringItem("") = IO.Path.GetDirectoryName(oDialog.FileName)
+                        WCSettings.StringItem("") = System.IO.Path.GetDirectoryName(oDialog.FileName)
 
                         ' get number of files
                         iFileCount = oDialog.FileNames.Length
@@ -200,37 +200,37 @@ Partial Public Class WhitelistCloud
                         If iFileCount > 15 Then ' too many files
 
                             ' show error label
-                            lbError.Text = ""
-                            lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-                            pnError.BringToFront()
+                            LabelStop.Text = ""
+                            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                            PanelStop.BringToFront()
 
                         Else
 
                             If iFileCount <> 1 Then PrepareMultipleImport()
 
                             ' set current view
-                            iCurrentView = 2
+                            LastScannedProgress = 2
 
                             ' show the wait panel
                             ShowWaitPanel()
 
                             ' set column width
                             If iFileCount > 11 Then
-                                dgvList.Columns(0).Width = iColumnWidthScroll
+                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidthScrollbar
                             Else
-                                dgvList.Columns(0).Width = iColumnWidthDefault
+                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
                             End If
 
                             ' loop its items
                             For Each sFile As String In oDialog.FileNames
 
                                 ' verify cancellation
-                                If bCancelImport Then Exit For
+                                If ScanCancelPending Then Exit For
 
                                 Try
 
                                     ' add each file
-                                    If IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
+                                    If System.IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
 
                                 Catch ex As Exception
 
@@ -250,9 +250,9 @@ Partial Public Class WhitelistCloud
             Else ' not connected
 
                 ' show error label
-                lbError.Text = ""
-                lbError.Top = CInt((pnError.Height - lbError.Height) / 2)
-                pnError.BringToFront()
+                LabelStop.Text = ""
+                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                PanelStop.BringToFront()
 
                 ' verify visibility
                 If Not Me.Visible Then ShowMainWindow()
@@ -275,6 +275,91 @@ Partial Public Class WhitelistCloud
         Await ConfirmUninstall()
 
     End Sub
+
+    ''' <summary>
+    ''' Looks up a file's verdict (a Windows system file, or the whitelist database) and keeps it in the local whitelist.
+    ''' </summary>
+    ''' <returns>The item with its verdict, or Nothing when none can be had.</returns>
+    Private Function AddWhitelistItem(item As WhitelistItem, iListMode As Integer) As WhitelistItem
+        Dim oResult As WhitelistItem = Nothing
+        Try
+            If serviceClient.IsValidWindowsSystemFile(item.FilePath) Then
+                oResult = New WhitelistItem(DateTime.Now, 1, 1, 1, item.FileName, item.FilePath, item.FileHash, item.FilePublisher, item.FileSize, -1, -1, -1, -1, -1,
+                                            WCSettings.StringItem(f.ea), 0, 0, 0, 0, Nothing, Nothing)
+            Else
+                Using oStored As WhitelistItem = ReadSingleDataByScan(item.FileHash, CLng(item.FileSize))
+                    If Not IsNothing(oStored) Then
+                        oResult = New WhitelistItem(oStored.TimeStamp, oStored.ValidFile, oStored.TrustedFile, oStored.SafeFile, item.FileName, item.FilePath, oStored.FileHash,
+                                                    oStored.FilePublisher, oStored.FileSize, oStored.SmartScreenResult, oStored.Algorithm1Probability, oStored.Algorithm2Probability,
+                                                    oStored.Algorithm3Probability, oStored.VoodooAiComposite, WCSettings.StringItem(f.ea), item.UserManuallyAllowed,
+                                                    item.UserFalsePositive, oStored.MachineID, oStored.ManualVerdict, oStored.ManualVerdictDate, oStored.MalwareAnalyst)
+                    End If
+                End Using
+            End If
+            If Not IsNothing(oResult) Then WhitelistDatabase.AddWhitelistItem(oResult)
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+            oResult = Nothing
+        End Try
+        Return oResult
+    End Function
+
+    ''' <summary>
+    ''' Clears the grid before several files are imported into it.
+    ''' </summary>
+    Private Sub PrepareMultipleImport()
+        DataGridViewSearch.Rows.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the wait panel while files are imported.
+    ''' </summary>
+    Private Sub ShowWaitPanel()
+        DisableDragDrop()
+        ProgressBar1.Visible = True
+        PanelShowConnection.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Ends an import: shows the imported file, the list of them or, when none was added, the message panel.
+    ''' </summary>
+    Private Sub ShowImportResult(bResult As Boolean, bUpdateView As Boolean)
+        ProgressBar1.Visible = False
+        PanelShowConnection.SendToBack()
+        LastScannedProgress = 0
+        ScanCancelPending = False
+        EnableDragDrop()
+        If bUpdateView Then
+            If DataGridViewSearch.Rows.Count = 0 Then
+                If Not bResult AndAlso LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
+                    LabelStop.Text = ""
+                End If
+                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+                PanelStop.BringToFront()
+            ElseIf DataGridViewSearch.Rows.Count = 1 Then
+                ShowSingleItemView()
+            Else
+                ShowScanResultView()
+                SortWhitelistGrid()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Asks for confirmation, then removes the program's firewall rules and its whitelist and closes it.
+    ''' </summary>
+    Private Async Function ConfirmUninstall() As Task
+        If MessageBox.Show("", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes Then
+            Return
+        End If
+        Try
+            Await serviceClient.ClearRulesAsync()
+            Await serviceClient.CleanupWhitelistAsync()
+        Catch ex As Exception
+            DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
+        End Try
+        Me.Close()
+    End Function
 
 End Class
 
