@@ -6,6 +6,8 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 PROJECTS="
 001_WhitelistCloud/src/WhitelistCloudProxy.csproj
+stubs/ServiceProcess/ServiceProcess.csproj
+001_WhitelistCloud/src/App.vbproj
 "
 TESTS="
 "
