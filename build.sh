@@ -7,6 +7,8 @@ export MONO_IOMAP=all
 PROJECTS="
 001_WhitelistCloud/src/WhitelistCloudProxy.csproj
 002_WhitelistCloudService/src/WhitelistCloudService.csproj
+stubs/ServiceProcess/ServiceProcess.csproj
+001_WhitelistCloud/src/App.vbproj
 "
 TESTS="
 002_WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
