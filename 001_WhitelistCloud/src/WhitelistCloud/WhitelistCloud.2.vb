@@ -106,20 +106,7 @@ Partial Public Class WhitelistCloud
         LabelConnectionUsername.Text = ""
         ScanCancelPending = False
         If updateView Then
-            If DataGridViewSearch.Rows.Count = 0 Then
-                If showScanMessage Then
-                    LabelStop.Text = ""
-                ElseIf LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
-                    LabelStop.Text = ""
-                End If
-                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
-                PanelStop.BringToFront()
-            ElseIf DataGridViewSearch.Rows.Count = 1 Then
-                ShowSingleItemView()
-            Else
-                ShowScanResultView()
-                SortWhitelistGrid()
-            End If
+            ShowUpdatedView(showScanMessage)
         End If
         ProgressBar1.Visible = False
         ProgressBar1.Value = 0
@@ -145,6 +132,26 @@ Partial Public Class WhitelistCloud
             LabelConnectionRemotePort.Visible = False
             ToolStripExit.Enabled = True
             WCSettings.BooleanItem("") = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the grid's rows: the message panel when there are none, the details of a single one, else the list.
+    ''' </summary>
+    Private Sub ShowUpdatedView(showScanMessage As Boolean)
+        If DataGridViewSearch.Rows.Count = 0 Then
+            If showScanMessage Then
+                LabelStop.Text = ""
+            ElseIf LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
+                LabelStop.Text = ""
+            End If
+            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+            PanelStop.BringToFront()
+        ElseIf DataGridViewSearch.Rows.Count = 1 Then
+            ShowSingleItemView()
+        Else
+            ShowScanResultView()
+            SortWhitelistGrid()
         End If
     End Sub
 

@@ -330,18 +330,7 @@ Partial Public Class WhitelistCloud
         ScanCancelPending = False
         EnableDragDrop()
         If bUpdateView Then
-            If DataGridViewSearch.Rows.Count = 0 Then
-                If Not bResult AndAlso LabelStop.Text <> "" & Math.Round(MaxFileSize / 1048576, 0) & "" Then
-                    LabelStop.Text = ""
-                End If
-                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
-                PanelStop.BringToFront()
-            ElseIf DataGridViewSearch.Rows.Count = 1 Then
-                ShowSingleItemView()
-            Else
-                ShowScanResultView()
-                SortWhitelistGrid()
-            End If
+            ShowUpdatedView(bResult)
         End If
     End Sub
 
