@@ -26,9 +26,9 @@ namespace System.ServiceProcess
 
         public string ServiceName { get; }
 
-        /// <summary>Folder of the lock files: $WHITELISTCLOUD_RUN_DIR, else /tmp/WhitelistCloud.</summary>
+        /// <summary>Folder of the lock files: $WHITELISTCLOUD_RUN_DIR, else the temp folder (/tmp).</summary>
         public static string LockDirectory =>
-            Environment.GetEnvironmentVariable("WHITELISTCLOUD_RUN_DIR") ?? Path.Combine(Path.GetTempPath(), "WhitelistCloud");
+            Environment.GetEnvironmentVariable("WHITELISTCLOUD_RUN_DIR") ?? Path.GetTempPath();
 
         public string LockFile => Path.Combine(LockDirectory, ServiceName + ".lock");
 
