@@ -13,6 +13,7 @@ stubs/ServiceProcess/ServiceProcess.csproj
 TESTS="
 002_WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
 002_WhitelistCloudService/tests/VBTests/VBTests.vbproj
+001_WhitelistCloud/tests/ClientTests/ClientTests.vbproj
 "
 for p in $PROJECTS $TESTS; do
   dotnet build "$p" -c Release -nologo -v:q -clp:ErrorsOnly
@@ -21,6 +22,8 @@ RUNNER="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 status=0
 for t in $TESTS; do
   dll="$(dirname "$t")/bin/Release/$(basename "$t" | sed 's/\.[a-z]*proj$//').dll"
-  mono "$RUNNER" "$dll" -noshadow -parallel none || status=1
+  display=""  # the client's window needs an X display
+  case "$t" in 001_WhitelistCloud/*) display="xvfb-run -a" ;; esac
+  $display mono "$RUNNER" "$dll" -noshadow -parallel none || status=1
 done
 exit $status
