@@ -70,7 +70,7 @@ Partial Public Class WhitelistCloud
         End Try
     End Sub
 
-    Private Sub BtnControlClose_Click(sender As Object, e As EventArgs)
+    Private Sub BtnControlClose_Click(sender As Object, e As EventArgs) Handles LabelConnectionUsername.Click
         LabelConnectionUsername.Enabled = False
         LabelConnectionUsername.Text = ""
         ScanCancelPending = True
@@ -186,7 +186,20 @@ Partial Public Class WhitelistCloud
         SearchingWorker.RunWorkerAsync(ScanType)
     End Sub
 
-    Private Sub BackgroundWorkerServiceScanStart(sender As Object, e As DoWorkEventArgs)
+    ''' <summary>
+    ''' The handling view's scan buttons: a quick scan (1) or a full one (2), whose results the grid then shows.
+    ''' </summary>
+    Private Sub BtnStartScan_Click(sender As Object, e As EventArgs) Handles ButtonWarningNo.Click, ButtonWarningYes.Click
+        IsStartScanNow = True
+        PanelConnectionTop.BringToFront()
+        BackgroundWorkerServiceScanHandler(If(sender Is ButtonWarningYes, 2, 1))
+    End Sub
+
+    Private Sub AutoScanTimer_Tick(sender As Object, e As EventArgs) Handles TimerDebug.Tick
+        BackgroundWorkerServiceScanHandler(1)
+    End Sub
+
+    Private Sub BackgroundWorkerServiceScanStart(sender As Object, e As DoWorkEventArgs) Handles SearchingWorker.DoWork
         WCSettings.DateTimeItem("") = DateTime.Now
 
         WatchWScanDuration = Stopwatch.StartNew
@@ -199,7 +212,7 @@ Partial Public Class WhitelistCloud
         serviceClient.Scan(selectedScanOption)
     End Sub
 
-    Private Sub BackgroundWorkerServiceScanFinished(sender As Object, e As RunWorkerCompletedEventArgs)
+    Private Sub BackgroundWorkerServiceScanFinished(sender As Object, e As RunWorkerCompletedEventArgs) Handles SearchingWorker.RunWorkerCompleted
         SearchingWorker.CancelAsync()
         If IsStartScanNow Then
             If CheckBoxOptionsMinimize.Checked Then
@@ -226,26 +239,26 @@ Partial Public Class WhitelistCloud
         End If
     End Sub
 
-    Private Sub BtnSettingsManagerAll_Click(sender As Object, e As EventArgs)
+    Private Sub BtnSettingsManagerAll_Click(sender As Object, e As EventArgs) Handles ButtonOptionsInstallService.Click
         If LastScannedProgress <> 2 Then
             SetMenueDefaultStatus()
             ChangeView1()
         End If
     End Sub
 
-    Private Sub BtnScanDescriptionHandling_Click(sender As Object, e As EventArgs)
+    Private Sub BtnScanDescriptionHandling_Click(sender As Object, e As EventArgs) Handles LabelOptionsUninsallProgress.Click
         If LastScannedProgress <> 2 Then
             ChangeView2()
         End If
     End Sub
 
-    Private Sub BtnScanDescriptionWhiteList_Click(sender As Object, e As EventArgs)
+    Private Sub BtnScanDescriptionWhiteList_Click(sender As Object, e As EventArgs) Handles ButtonInstallService.Click
         If LastScannedProgress <> 2 Then
             ChangeView3()
         End If
     End Sub
 
-    Private Sub BtnScanDescriptionCleaning_Click(sender As Object, e As EventArgs)
+    Private Sub BtnScanDescriptionCleaning_Click(sender As Object, e As EventArgs) Handles LabelOptionsServiceStatus.Click
         If LastScannedProgress <> 2 Then
             ChangeView4()
         End If
@@ -355,9 +368,7 @@ Partial Public Class WhitelistCloud
                 addRow = True
             End If
             If addRow Then
-                DataGridViewSearch.Rows.Add(item.FileName, item.FilePath, item.FileHash, item.FilePublisher,
-                                                Math.Round(item.FileSize / 1048576, 2).ToString("") & "",
-                                                item.FileSize, status)
+                AddGridRow(item, status)
             End If
         Next
         If DataGridViewSearch.Rows.Count > 11 Then
@@ -368,6 +379,35 @@ Partial Public Class WhitelistCloud
         SortWhitelistGrid()
         DataGridViewSearch.Focus()
         DataGridViewSearch.ClearSelection()
+    End Sub
+
+    Private Sub AddGridRow(item As WhitelistItem, status As String)
+        DataGridViewSearch.Rows.Add(item.FileName, item.FilePath, item.FileHash, item.FilePublisher,
+                                        Math.Round(item.FileSize / 1048576, 2).ToString("") & "",
+                                        item.FileSize, status)
+    End Sub
+
+    ''' <summary>
+    ''' The search box: the grid shows the whitelist's entries whose file name holds its text.
+    ''' </summary>
+    Private Sub TextBoxNotes_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBoxNotes.KeyUp
+        DataGridViewSearch.Rows.Clear()
+        For Each item As WhitelistItem In WhitelistDatabase.GetAllWhitelistItems().ToList()
+            If item.FileName.ToLower().Contains(TextBoxNotes.Text.ToLower()) Then
+                AddGridRow(item, GetWhitelistItemStatus(item))
+            End If
+        Next
+        SortWhitelistGrid()
+    End Sub
+
+    ''' <summary>
+    ''' Clicking the size column's header orders the rows by the file size in bytes that the hidden column 5 holds.
+    ''' </summary>
+    Private Sub DataGridViewSearch_SortCompare(sender As Object, e As DataGridViewSortCompareEventArgs) Handles DataGridViewSearch.SortCompare
+        If e.Column.Index = 4 Then
+            e.SortResult = CLng(DataGridViewSearch.Rows(e.RowIndex1).Cells(5).Value).CompareTo(CLng(DataGridViewSearch.Rows(e.RowIndex2).Cells(5).Value))
+            e.Handled = True
+        End If
     End Sub
 
     Private Sub SetMenueDefaultStatus()
@@ -398,13 +438,25 @@ Partial Public Class WhitelistCloud
     ''' </summary>
     Private Sub ShowSingleItemView()
         If DataGridViewSearch.RowCount > 0 Then
-            Dim row As DataGridViewRow = DataGridViewSearch.Rows(0)
-            Dim flag As Integer = If(CStr(row.Cells(6).Value) = Tx(7), -1, 1)
-            ListView_SelectedIndexChanged(New WhitelistItem(DateTime.Now, 1, 0, If(flag = -1, 0, 1), CStr(row.Cells(0).Value), CStr(row.Cells(1).Value),
-                                                            CStr(row.Cells(2).Value), CStr(row.Cells(3).Value), CULng(row.Cells(5).Value), -1, -1, -1, -1, -1,
-                                                            WCSettings.StringItem(f.ea), flag, flag, 0, 0, Nothing, Nothing))
+            ShowRowDetails(DataGridViewSearch.Rows(0))
         End If
         PanelConnectionTop.SendToBack()
+    End Sub
+
+    ''' <summary>
+    ''' A click on a row of the grid (not while a scan or an import runs) shows that row's item in the details panel.
+    ''' </summary>
+    Private Sub DataGridViewSearch_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridViewSearch.CellMouseDown
+        If e.RowIndex >= 0 AndAlso LastScannedProgress = 0 Then
+            ShowRowDetails(DataGridViewSearch.Rows(e.RowIndex))
+        End If
+    End Sub
+
+    Private Sub ShowRowDetails(row As DataGridViewRow)
+        Dim flag As Integer = If(CStr(row.Cells(6).Value) = Tx(7), -1, 1)
+        ListView_SelectedIndexChanged(New WhitelistItem(DateTime.Now, 1, 0, If(flag = -1, 0, 1), CStr(row.Cells(0).Value), CStr(row.Cells(1).Value),
+                                                        CStr(row.Cells(2).Value), CStr(row.Cells(3).Value), CULng(row.Cells(5).Value), -1, -1, -1, -1, -1,
+                                                        WCSettings.StringItem(f.ea), flag, flag, 0, 0, Nothing, Nothing))
     End Sub
 
     ''' <summary>

@@ -142,13 +142,7 @@ Partial Public Class WhitelistCloud
 
         Else ' not connected
 
-            ' show error label
-            LabelStop.Text = ""
-            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
-            PanelStop.BringToFront()
-
-            ' verify visibility
-            If Not Me.Visible Then ShowMainWindow()
+            ShowNoConnectionError()
 
         End If
 
@@ -158,10 +152,6 @@ Partial Public Class WhitelistCloud
     ''' Imports the files selected in a file dialog.
     ''' </summary>
     Private Async Function ImportFilesFromDialog() As Task
-
-        ' variables
-        Dim iFileCount As Integer ' number of selected files
-        Dim bResult As Boolean ' result of the operation
 
         Try
 
@@ -193,55 +183,7 @@ Partial Public Class WhitelistCloud
                         ' save directory
                         WCSettings.StringItem("") = System.IO.Path.GetDirectoryName(oDialog.FileName)
 
-                        ' get number of files
-                        iFileCount = oDialog.FileNames.Length
-
-                        ' verify number of files
-                        If iFileCount > 15 Then ' too many files
-
-                            ' show error label
-                            LabelStop.Text = ""
-                            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
-                            PanelStop.BringToFront()
-
-                        Else
-
-                            If iFileCount <> 1 Then PrepareMultipleImport()
-
-                            ' set current view
-                            LastScannedProgress = 2
-
-                            ' show the wait panel
-                            ShowWaitPanel()
-
-                            ' set column width
-                            If iFileCount > 11 Then
-                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidthScrollbar
-                            Else
-                                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
-                            End If
-
-                            ' loop its items
-                            For Each sFile As String In oDialog.FileNames
-
-                                ' verify cancellation
-                                If ScanCancelPending Then Exit For
-
-                                Try
-
-                                    ' add each file
-                                    If System.IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
-
-                                Catch ex As Exception
-
-                                End Try
-
-                            Next
-
-                            ' show result
-                            ShowImportResult(bResult, True)
-
-                        End If
+                        Await ImportFiles(oDialog.FileNames)
 
                     End If
 
@@ -249,13 +191,7 @@ Partial Public Class WhitelistCloud
 
             Else ' not connected
 
-                ' show error label
-                LabelStop.Text = ""
-                LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
-                PanelStop.BringToFront()
-
-                ' verify visibility
-                If Not Me.Visible Then ShowMainWindow()
+                ShowNoConnectionError()
 
             End If
 
@@ -266,6 +202,101 @@ Partial Public Class WhitelistCloud
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' Imports up to 15 files (from the dialog or dropped on the window) and shows the result.
+    ''' </summary>
+    Private Async Function ImportFiles(sFiles As String()) As Task
+
+        ' variables
+        Dim iFileCount As Integer ' number of selected files
+        Dim bResult As Boolean ' result of the operation
+
+        ' get number of files
+        iFileCount = sFiles.Length
+
+        ' verify number of files
+        If iFileCount > 15 Then ' too many files
+
+            ' show error label
+            LabelStop.Text = ""
+            LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+            PanelStop.BringToFront()
+
+        Else
+
+            If iFileCount <> 1 Then PrepareMultipleImport()
+
+            ' set current view
+            LastScannedProgress = 2
+
+            ' show the wait panel
+            ShowWaitPanel()
+
+            ' set column width
+            If iFileCount > 11 Then
+                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidthScrollbar
+            Else
+                DataGridViewSearch.Columns(0).Width = DatagridviewColumnWidth
+            End If
+
+            ' loop its items
+            For Each sFile As String In sFiles
+
+                ' verify cancellation
+                If ScanCancelPending Then Exit For
+
+                Try
+
+                    ' add each file
+                    If System.IO.File.Exists(sFile) Then bResult = Await AddFileFromDragDrop(sFile, iFileCount)
+
+                Catch ex As Exception
+
+                End Try
+
+            Next
+
+            ' show result
+            ShowImportResult(bResult, True)
+
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' The handling view's import button: the file dialog.
+    ''' </summary>
+    Private Async Sub BtnImportFiles_Click(sender As Object, e As EventArgs) Handles ButtonWarningFinish.Click
+        Await ImportFilesFromDialog()
+    End Sub
+
+    Private Sub DropTarget_DragEnter(sender As Object, e As DragEventArgs) Handles PanelOptions3.DragEnter, PanelWarning.DragEnter, DataGridViewSearch.DragEnter, PanelOptions2.DragEnter, PanelShowConnection3.DragEnter, PanelStop.DragEnter
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+    End Sub
+
+    ''' <summary>
+    ''' Files dropped on the views or the grid are imported as the dialog's are.
+    ''' </summary>
+    Private Async Sub DropTarget_DragDrop(sender As Object, e As DragEventArgs) Handles PanelOptions3.DragDrop, PanelWarning.DragDrop, DataGridViewSearch.DragDrop, PanelOptions2.DragDrop, PanelShowConnection3.DragDrop, PanelStop.DragDrop
+        If Utilities.CheckForInternetConnection() Then
+            Await ImportFiles(CType(e.Data.GetData(DataFormats.FileDrop), String()))
+        Else
+            ShowNoConnectionError()
+        End If
+    End Sub
+
+    Private Sub ShowNoConnectionError()
+
+        ' show error label
+        LabelStop.Text = ""
+        LabelStop.Top = CInt((PanelStop.Height - LabelStop.Height) / 2)
+        PanelStop.BringToFront()
+
+        ' verify visibility
+        If Not Me.Visible Then ShowMainWindow()
+
+    End Sub
 
     ''' <summary>
     ''' Asks for confirmation to uninstall the application.

@@ -31,7 +31,7 @@ Partial Public Class WhitelistCloud
         End Try
     End Sub
 
-    Private Async Sub RefreshOnClick(sender As Object, e As EventArgs)
+    Private Async Sub RefreshOnClick(sender As Object, e As EventArgs) Handles ButtonOptions2Close.Click
         Await RefreshAsync()
     End Sub
 
