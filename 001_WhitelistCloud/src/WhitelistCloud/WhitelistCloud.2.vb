@@ -195,10 +195,6 @@ Partial Public Class WhitelistCloud
         BackgroundWorkerServiceScanHandler(If(sender Is ButtonWarningYes, 2, 1))
     End Sub
 
-    Private Sub AutoScanTimer_Tick(sender As Object, e As EventArgs) Handles TimerDebug.Tick
-        BackgroundWorkerServiceScanHandler(1)
-    End Sub
-
     Private Sub BackgroundWorkerServiceScanStart(sender As Object, e As DoWorkEventArgs) Handles SearchingWorker.DoWork
         WCSettings.DateTimeItem("") = DateTime.Now
 
