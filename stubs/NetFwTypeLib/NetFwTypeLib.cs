@@ -7,7 +7,10 @@ using System.Collections;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
+
+[assembly: InternalsVisibleTo("WhitelistCloud.Stubs.ServiceProcess")]
 
 namespace NetFwTypeLib
 {

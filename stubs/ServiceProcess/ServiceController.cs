@@ -1,6 +1,8 @@
 // Stand-in for the Windows service control manager (System.ServiceProcess.ServiceController), which
 // Mono does not implement on Linux. A service counts as running while its mono-service lock file names
-// a live process; Start runs the service's exe with mono-service. Only the members the client calls.
+// a live process; Start runs the service's exe with mono-service. The Windows Firewall service (MpsSvc) is
+// the firewall stand-in (stubs/NetFwTypeLib): it runs while that firewall keeps its state file on this
+// machine. Only the members the client and the service call.
 using System;
 using System.Diagnostics;
 using System.IO;
@@ -39,6 +41,8 @@ namespace System.ServiceProcess
         {
             get
             {
+                if (ServiceName == "MpsSvc")
+                    return File.Exists(NetFwTypeLib.FirewallStore.StateFile) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
                 if (IsAlive(ReadPid()))
                     return ServiceControllerStatus.Running;
                 return starting != null && !starting.HasExited ? ServiceControllerStatus.StartPending : ServiceControllerStatus.Stopped;

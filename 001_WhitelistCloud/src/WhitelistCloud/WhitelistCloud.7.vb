@@ -270,7 +270,7 @@ Partial Public Class WhitelistCloud
     ''' <summary>
     ''' Asks for confirmation to uninstall the application.
     ''' </summary>
-    Private Async Sub UninstallClick(sender As Object, e As EventArgs)
+    Private Async Sub UninstallClick(sender As Object, e As EventArgs) Handles ButtonOptionsUninstallService.Click
 
         Await ConfirmUninstall()
 

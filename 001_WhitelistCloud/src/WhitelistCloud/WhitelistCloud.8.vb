@@ -6,11 +6,11 @@ Partial Public Class WhitelistCloud
         Await RefreshAsync()
     End Sub
 
-    Private Async Sub RefreshOnMouseClick(sender As Object, e As MouseEventArgs)
+    Private Async Sub RefreshOnMouseClick(sender As Object, e As MouseEventArgs) Handles LabelUpdateLastChecked.MouseClick
         Await RefreshAsync()
     End Sub
 
-    Private Async Sub ToggleFirewallButton_Click(sender As Object, e As EventArgs)
+    Private Async Sub ToggleFirewallButton_Click(sender As Object, e As EventArgs) Handles ButtonOptions2OK.Click
         Try
             If ButtonOptions2OK.Text = "" Then Exit Sub
             ButtonOptions2OK.Text = ""
@@ -31,7 +31,7 @@ Partial Public Class WhitelistCloud
         End Try
     End Sub
 
-    Private Async Sub RefreshOnClick(sender As Object, e As EventArgs)
+    Private Async Sub RefreshOnClick(sender As Object, e As EventArgs) Handles ButtonOptions2Close.Click
         Await RefreshAsync()
     End Sub
 
@@ -47,6 +47,35 @@ Partial Public Class WhitelistCloud
         UpdateFirewallStatus()
         UpdateAfterBackgroundWork()
     End Function
+
+    Private Sub ShowOptions() Handles ToolStripStartup.Click
+        ShowMainWindow()
+        ChangeView4()
+    End Sub
+
+    Private Sub AutoScan_Tick(sender As Object, e As EventArgs) Handles TimerDebug.Tick
+        BackgroundWorkerServiceScanHandler(1)
+    End Sub
+
+    Private Sub CheckForUpdates(sender As Object, e As MouseEventArgs) Handles LabelUpdateUpdateStatus.MouseClick
+        If Not CheckDependencies.IsBusy Then CheckDependencies.RunWorkerAsync()
+    End Sub
+
+    Private Sub DownloadUpdate(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles CheckDependencies.DoWork
+        Using downloader As New UpdateDownloader
+            e.Result = downloader.Download()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Runs the downloaded setup and leaves the program for it; a failed download is logged by UpdateDownloader.
+    ''' </summary>
+    Private Sub DownloadUpdateFinished(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles CheckDependencies.RunWorkerCompleted
+        If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
+            Process.Start(CStr(e.Result))
+            CloseWhitelistmanager()
+        End If
+    End Sub
 
 End Class
 

@@ -315,7 +315,7 @@ Partial Public Class WhitelistCloud
     End Sub
 
 
-    Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown, ButtonOptions.MouseDown, NotifyIcon1.MouseDoubleClick
 
         If LastScannedProgress > 0 Then
 
@@ -345,7 +345,7 @@ Partial Public Class WhitelistCloud
         End Try
     End Sub
 
-    Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove, ButtonSearching.MouseDown
 
         ToggleWindow()
     End Sub
@@ -448,7 +448,7 @@ Partial Public Class WhitelistCloud
     ''' <summary>
     ''' Shows the window transparent and lets the fade-in timer bring it up.
     ''' </summary>
-    Private Sub ShowMainWindow()
+    Private Sub ShowMainWindow() Handles ToolStripShow.Click
         Me.Opacity = 0
         Me.Visible = True
         SetTrayOnly(False)
@@ -495,7 +495,7 @@ Partial Public Class WhitelistCloud
         End Select
     End Function
 
-    Private Sub CloseWhitelistmanager()
+    Private Sub CloseWhitelistmanager() Handles ToolStripExit.Click
         Me.Close()
     End Sub
 End Class

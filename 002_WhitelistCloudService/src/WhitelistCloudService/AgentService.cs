@@ -1,7 +1,8 @@
+extern alias WindowsServices;
 using System;
 using System.IO;
 using System.ServiceModel;
-using System.ServiceProcess;
+using WindowsServices::System.ServiceProcess;
 using WhitelistCloudService.VBProcessWatcher;
 
 namespace WhitelistCloudService
