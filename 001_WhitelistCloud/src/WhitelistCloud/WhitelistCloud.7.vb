@@ -342,8 +342,8 @@ Partial Public Class WhitelistCloud
             Return
         End If
         Try
-            Await serviceClient.ClearRulesAsync()
-            Await serviceClient.CleanupWhitelistAsync()
+            Await Helper.RunAsync(AddressOf serviceClient.ClearRules)
+            Await Helper.RunAsync(AddressOf serviceClient.CleanupWhitelist)
         Catch ex As Exception
             DeveloperLog.LogError("" & ex.Message & "" & ex.StackTrace)
         End Try
