@@ -32,7 +32,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub QuickScanButtonStartsTheScanAndKeepsItsTime()
+    Public Sub QuickScanButtonStartsTheScanAndKeepsItsTimeAndCancelStopsIt()
         Using form As WhitelistCloud.WhitelistCloud = Window.Open()
             Dim before As DateTime = DateTime.Now
             Window.Run(Window.Member(Of Button)(form, "ButtonWarningNo"), "OnClick", EventArgs.Empty)
@@ -40,6 +40,11 @@ Public Class JobTests
             Assert.InRange(WCSettings.DateTimeItem(String.Empty), before, DateTime.Now)
             Assert.True(Window.InFront(Window.Member(Of Panel)(form, "PanelConnectionTop")))
             Assert.False(Window.Member(Of Panel)(form, "PanelStop").AllowDrop)
+
+            Dim cancel As Control = Window.Member(Of Control)(form, "LabelConnectionUsername")
+            Window.Run(cancel, "OnClick", EventArgs.Empty)
+            Assert.False(cancel.Enabled)
+            Assert.True(Window.Member(Of ComponentModel.BackgroundWorker)(form, "SearchingWorker").CancellationPending)
         End Using
     End Sub
 
@@ -94,6 +99,19 @@ Public Class JobTests
             Window.Pump(Function() FirewallState()(0) = "enabled=True")
 
             Assert.Equal({"enabled=True"}, FirewallState())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UninstallAnsweredNoKeepsTheRulesAndTheWindow()
+        Using form As WhitelistCloud.WhitelistCloud = Window.Open()
+            File.WriteAllLines(Path.Combine(Window.Folder, "firewall.txt"), {"enabled=True", "Whitelist agent - C:\Apps\tool.exe" & ControlChars.Tab & "C:\Apps\tool.exe" & ControlChars.Tab & "2" & ControlChars.Tab & "0" & ControlChars.Tab & "2147483647" & ControlChars.Tab & "256" & ControlChars.Tab & "True" & ControlChars.Tab & "All"})
+            Window.Answer(DialogResult.No)
+
+            Window.Run(Window.Member(Of Control)(form, "ButtonOptionsUninstallService"), "OnClick", EventArgs.Empty)
+
+            Assert.False(form.IsDisposed)
+            Assert.Equal(2, FirewallState().Length)
         End Using
     End Sub
 
