@@ -88,7 +88,8 @@ namespace ServiceTests
         {
             using (Process sleep = Process.Start(new ProcessStartInfo("sleep", "5") { UseShellExecute = false }))
             {
-                string expected = Path.GetFullPath(sleep.MainModule.FileName).ToLower();
+                System.Threading.SpinWait.SpinUntil(() => Process.GetProcessById(sleep.Id).MainModule.FileName.EndsWith("sleep"), 5000); // until the fork has run sleep
+                string expected = Path.GetFullPath(Process.GetProcessById(sleep.Id).MainModule.FileName).ToLower();
                 Assert.Equal(expected, client.GetGUIProcessPath(sleep.Id));
                 sleep.Kill();
             }
