@@ -315,7 +315,18 @@ Partial Public Class WhitelistCloud
     End Sub
 
 
-    Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown, ButtonOptions.MouseDown, NotifyIcon1.MouseDoubleClick
+    Private Sub DragSurface_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        holdActive = True
+        offsetX = Cursor.Position.X - Me.Left
+        offsetY = Cursor.Position.Y - Me.Top
+    End Sub
+
+    Private Sub DragSurface_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+        holdActive = False
+        ApplyLayout()
+    End Sub
+
+    Private Sub TrayIcon_Click(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ButtonOptions.MouseDown, NotifyIcon1.MouseDoubleClick
 
         If LastScannedProgress > 0 Then
 
@@ -345,7 +356,14 @@ Partial Public Class WhitelistCloud
         End Try
     End Sub
 
-    Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove, ButtonSearching.MouseDown
+    Private Sub DragSurface_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+        If holdActive Then
+            Me.Top = Cursor.Position.Y - offsetY
+            Me.Left = Cursor.Position.X - offsetX
+        End If
+    End Sub
+
+    Private Sub TrayMenu_Click(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ButtonSearching.MouseDown
 
         ToggleWindow()
     End Sub
