@@ -116,6 +116,21 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DraggingTheWindowMovesItAndKeepsItsPlace()
+        Using form As WhitelistCloud.WhitelistCloud = Window.Open()
+            form.Location = New Drawing.Point(100, 100)
+            Cursor.Position = New Drawing.Point(200, 200)
+            Window.Run(form, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+            Cursor.Position = New Drawing.Point(230, 250)
+            Window.Run(form, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 130, 150, 0))
+            Window.Run(form, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 150, 0))
+
+            Assert.Equal(New Drawing.Point(130, 150), form.Location)
+            Assert.Equal(150, WCSettings.IntegerItem(String.Empty))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TrayMenuSettingsShowsTheOptionsView()
         Using form As WhitelistCloud.WhitelistCloud = Window.Open()
             Window.Run(Window.Member(Of ToolStripMenuItem)(form, "ToolStripStartup"), "OnClick", EventArgs.Empty)
