@@ -20,33 +20,6 @@ Public Module AppGlobals
         Return extension = ".exe"
     End Function
 
-    ' The same globals under the names the window uses.
-    Public ReadOnly Property gy As String
-        Get
-            Return ServiceName
-        End Get
-    End Property
-    Public ReadOnly Property bj As String
-        Get
-            Return WhitelistFilePath
-        End Get
-    End Property
-    Public ReadOnly Property bk As WhitelistStorage
-        Get
-            Return WhitelistDatabase
-        End Get
-    End Property
-    Public ReadOnly Property bl As Long
-        Get
-            Return MaxFileSize
-        End Get
-    End Property
-    Public ReadOnly Property lf As String
-        Get
-            Return FirewallManagerProgId
-        End Get
-    End Property
-
     ' Setting keys, captions, messages and colours the program hides.
     Public ReadOnly by As String = String.Empty, bv As String = String.Empty, cd As String = String.Empty, cm As String = String.Empty, dz As String = String.Empty, ea As String = String.Empty
     Public ReadOnly eb As String = String.Empty, eg As String = String.Empty, fi As String = String.Empty, fj As String = String.Empty, fr As String = String.Empty, gk As String = String.Empty

@@ -34,15 +34,15 @@ Partial Public Class WhitelistCloud
 
 
     Private Sub ShowFileSizeError()
-        LabelStop.Text = Tx(67) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(70)
+        LabelStop.Text = Tx(67) & Math.Round(AppGlobals.MaxFileSize / 1024 ^ 2, 0) & Tx(70)
     End Sub
 
     Private Sub le()
-        LabelStop.Text = Tx(68) & Math.Round(f.bl / 1024 ^ 2, 0) & Tx(63)
+        LabelStop.Text = Tx(68) & Math.Round(AppGlobals.MaxFileSize / 1024 ^ 2, 0) & Tx(63)
     End Sub
 
     Private Sub BackgroundWork()
-        f.bk.UpdateUserFalsePositive(currentWhitelistItem)
+        AppGlobals.WhitelistDatabase.UpdateUserFalsePositive(currentWhitelistItem)
         ListView_SelectedIndexChanged(currentWhitelistItem)
     End Sub
 

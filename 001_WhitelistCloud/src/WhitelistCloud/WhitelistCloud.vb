@@ -238,7 +238,7 @@ Partial Public Class WhitelistCloud
 
         Try
 
-            Using serviceController As New ServiceController(f.gy)
+            Using serviceController As New ServiceController(AppGlobals.ServiceName)
                 If serviceController.Status = ServiceControllerStatus.Stopped Then
                     serviceController.Start()
                     serviceController.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromMinutes(2))
@@ -265,8 +265,8 @@ Partial Public Class WhitelistCloud
             System.Environment.[Exit](-1)
         End Try
 
-        If System.IO.File.Exists(f.bj) = False Then
-            If Storage.InitializeWhitelistFileSchema(f.bj) = False Then
+        If System.IO.File.Exists(AppGlobals.WhitelistFilePath) = False Then
+            If Storage.InitializeWhitelistFileSchema(AppGlobals.WhitelistFilePath) = False Then
                 DeveloperLog.LogInfo(f.ir)
             End If
         End If
@@ -372,7 +372,7 @@ Partial Public Class WhitelistCloud
     Private Sub CheckFirewall()
         Dim firewallManager As NetFwTypeLib.INetFwMgr
 
-        firewallManager = CreateObject(f.lf)
+        firewallManager = CreateObject(AppGlobals.FirewallManagerProgId)
 
         If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
             Return
@@ -392,7 +392,7 @@ Partial Public Class WhitelistCloud
     Private Sub UpdateFirewallStatus()
         Dim firewallManager As NetFwTypeLib.INetFwMgr
 
-        firewallManager = CreateObject(f.lf)
+        firewallManager = CreateObject(AppGlobals.FirewallManagerProgId)
 
         If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
             LabelUpdateLastChecked.Text = f.ha
@@ -446,7 +446,7 @@ Partial Public Class WhitelistCloud
     ''' Reads the whitelist's count of entries that are not safe into the settings the scan views show.
     ''' </summary>
     Private Sub LoadStatistics()
-        WCSettings.IntegerItem("") = f.bk.GetNotSafeItemsCount()
+        WCSettings.IntegerItem("") = AppGlobals.WhitelistDatabase.GetNotSafeItemsCount()
     End Sub
 
     Private Sub BuildTrayMenu()
