@@ -344,8 +344,9 @@ namespace WhitelistCloudService
                         }
                         else if (CheckFileListForMatch(whitelistItem.FilePath, whitelistItem.FileHash) == true)
                         {
-                            //check to see if the whitelist item exists on server
-                            while (true)
+                            //check to see if the whitelist item exists on server, for as long as the upload may take (300 s)
+                            returnValue = false;
+                            for (int attempt = 0; attempt < 300; attempt++)
                             {
                                 using (WhitelistItem result = GetWhitelistItem(whitelistItem.FileHash, (long)whitelistItem.FileSize))
                                 {
@@ -666,7 +667,7 @@ namespace WhitelistCloudService
 
                 signatureValidated = IsValidWindowsSystemFile(processPath);
 
-                if (signatureValidated || processPath.StartsWith("C:\\Windows\\"))
+                if (signatureValidated || processPath.StartsWith("C:\\Windows\\", StringComparison.OrdinalIgnoreCase))
                     returnValue = "Local Accounts";
 
                 cert = X509Certificate2.CreateFromSignedFile(processPath);
@@ -688,7 +689,7 @@ namespace WhitelistCloudService
                     {
                         publisher = certificate.SubjectName.Name.Substring(certificate.SubjectName.Name.IndexOf("O=")).Replace("O=", "");
 
-                        publisher = publisher.Substring(0, publisher.IndexOf("\"") - 3).TrimEnd(new char[] { ',' }).Replace("\"", "").Replace(",", "").Trim(); //finally gets least complex string (removes down to first quotation mark, cleans odd formatting)
+                        publisher = (publisher.IndexOf("\"") >= 3 ? publisher.Substring(0, publisher.IndexOf("\"") - 3) : publisher.Split(',')[0]).TrimEnd(new char[] { ',' }).Replace("\"", "").Replace(",", "").Trim(); //finally gets least complex string (removes down to first quotation mark, or else to the next field, cleans odd formatting)
                     }
                     else
                     {

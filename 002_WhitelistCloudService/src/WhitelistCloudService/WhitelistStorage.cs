@@ -14,9 +14,9 @@ namespace WhitelistCloudService
             CultureInfo.InvariantCulture, 
             @"CREATE TABLE {0} " +
             @"( " +
-            @"{1} VARCHAR PRIMARY KEY, {2} VARCHAR, {3} VARCHAR, {4} VARCHAR, {5} VARCHAR, " +
-            @"{6} DATETIME, {7} INTEGER, {8} INTEGER, {9} INTEGER, {10} INTEGER, " +
-            @"{11} INTEGER, {12} INTEGER, {13} REAL, {14} REAL, {15} REAL, {16} REAL, {17} VARCHAR, " +
+            @"{1} VARCHAR PRIMARY KEY, {2} VARCHAR, {3} VARCHAR, {4} VARCHAR, {5} DATETIME, " +
+            @"{6} INTEGER, {7} INTEGER, {8} DATETIME, {9} INTEGER, {10} INTEGER, " +
+            @"{11} INTEGER, {12} REAL, {13} REAL, {14} REAL, {15} REAL, {16} VARCHAR, {17} INTEGER, " +
             @"{18} INTEGER, {19} INTEGER, {20} INTEGER, {21} VARCHAR " +
             @");",
             Storage.ItemTableName, 
@@ -297,8 +297,8 @@ namespace WhitelistCloudService
                                     user = readerInfo.GetString(readerInfo.GetOrdinal(Storage.ItemTableUserColumn));
 
                                 int manualVerdict = 0;
-                                if (!readerInfo.IsDBNull(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictSafeFileColumn)))
-                                    manualVerdict = readerInfo.GetInt32(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictSafeFileColumn));
+                                if (!readerInfo.IsDBNull(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictColumn)))
+                                    manualVerdict = readerInfo.GetInt32(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictColumn));
 
                                 int machineId = 0;
                                 if (!readerInfo.IsDBNull(readerInfo.GetOrdinal(Storage.ItemTableMachineIdColumn)))
@@ -310,15 +310,15 @@ namespace WhitelistCloudService
 
                                 DateTime manualVerdictDate = new DateTime();
                                 if (!readerInfo.IsDBNull(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictDateColumn)))
-                                    manualVerdictDate = Convert.ToDateTime(readerInfo.GetDateTime(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictColumn)), DateTimeFormatInfo.InvariantInfo);
+                                    manualVerdictDate = Convert.ToDateTime(readerInfo.GetDateTime(readerInfo.GetOrdinal(Storage.ItemTableManualVerdictDateColumn)), DateTimeFormatInfo.InvariantInfo);
 
                                 string malwareAnalyst = string.Empty;
                                 if (!readerInfo.IsDBNull(readerInfo.GetOrdinal(Storage.ItemTableMalwareAnalystColumn)))
                                     malwareAnalyst = readerInfo.GetString(readerInfo.GetOrdinal(Storage.ItemTableMalwareAnalystColumn));
 
-                                items.Add(new WhitelistItem(itemAddedDate, smartscreenResult, userManaulAllow, userFP, fileHash, fileName, filePath, filePublisher,
-                                        (ulong)fileSize, validFile, alg1, alg2, alg3, composite, user, trustedFile, manualVerdict, machineId,
-                                        safeFile, manualVerdictDate, malwareAnalyst));
+                                items.Add(new WhitelistItem(itemAddedDate, validFile, trustedFile, safeFile, fileName, filePath, fileHash, filePublisher,
+                                        (ulong)fileSize, smartscreenResult, alg1, alg2, alg3, composite, user, userManaulAllow, userFP, machineId,
+                                        manualVerdict, manualVerdictDate, malwareAnalyst));
                             }
                         }
                     }

@@ -84,6 +84,25 @@ namespace ServiceTests
         }
 
         [Fact]
+        public void AWhitelistItemAddedIsReadBackWithItsOwnValues()
+        {
+            // The file's connection string is hidden (README): the path handed in carries it.
+            string file = "Data Source=" + Path.Combine(folder, "whitelist.db") + ";Enlist=False";
+            Assert.True(global::WhitelistCloudService.Storage.InitializeWhitelistFileSchema(file));
+            var storage = new global::WhitelistCloudService.WhitelistStorage(file);
+            var verdictDate = new DateTime(2024, 5, 6, 7, 8, 9);
+            Assert.True(storage.AddWhitelistItem(new global::WhitelistCloudService.WhitelistItem(DateTime.Now, 1, 2, 3, "tool.exe", @"c:\apps\tool.exe", "ABC", "Publisher", 42UL,
+                4, 0.1, 0.2, 0.3, 0.4, "user", 5, 6, 7, 8, verdictDate, "analyst")));
+
+            var item = System.Linq.Enumerable.Single(storage.GetAllWhitelistItems());
+
+            Assert.Equal(new object[] { 1, 2, 3, "tool.exe", @"c:\apps\tool.exe", "ABC", "Publisher", 42UL, 4, 0.1, 0.2, 0.3, 0.4, "user", 5, 6, 7, 8, verdictDate, "analyst" },
+                new object[] { item.ValidFile, item.TrustedFile, item.SafeFile, item.FileName, item.FilePath, item.FileHash, item.FilePublisher, item.FileSize,
+                    item.SmartScreenResult, item.Algorithm1Probability, item.Algorithm2Probability, item.Algorithm3Probability, item.VoodooAiComposite, item.User,
+                    item.UserManuallyAllowed, item.UserFalsePositive, item.MachineID, item.ManualVerdict, item.ManualVerdictDate, item.MalwareAnalyst });
+        }
+
+        [Fact]
         public void GetGUIProcessPathGivesTheProcessExecutable()
         {
             using (Process sleep = Process.Start(new ProcessStartInfo("sleep", "5") { UseShellExecute = false }))
