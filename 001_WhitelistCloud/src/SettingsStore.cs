@@ -20,7 +20,7 @@ internal class SettingsStore
 
 	private StoredValue Load(string name)
 	{
-		string query = string.Format(StringTable.uk("", 7), StringTable.uk("", 5), name);
+		string query = string.Format(StringTable.uk("", 7), StringTable.uk("", 5));
 		StoredValue result = default(StoredValue);
 		try
 		{
@@ -30,6 +30,7 @@ internal class SettingsStore
 				using (SQLiteCommand command = new SQLiteCommand(connection))
 				{
 					command.CommandText = query;
+					DatabaseHelper.dg(command, StringTable.uk("", 1), name);
 					using (SQLiteDataReader reader = command.ExecuteReader())
 					{
 						if (reader.Read())
@@ -233,7 +234,8 @@ internal class SettingsStore
 				{
 					if (Contains(name))
 					{
-						command.CommandText = string.Format(StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 7), name);
+						command.CommandText = string.Format(StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 7));
+						DatabaseHelper.dg(command, StringTable.uk("", 1), name);
 						return command.ExecuteNonQuery() == 1;
 					}
 					return false;
@@ -257,15 +259,15 @@ internal class SettingsStore
 				{
 					if (!Contains(name))
 					{
-						command.CommandText = string.Format(StringTable.uk("", 3), StringTable.uk("", 1), StringTable.uk("", 4), StringTable.uk("", 2), StringTable.uk("", 0), name, (int)type, value);
+						command.CommandText = string.Format(StringTable.uk("", 3), StringTable.uk("", 1), StringTable.uk("", 4), StringTable.uk("", 2), StringTable.uk("", 0));
 					}
 					else
 					{
 						command.CommandText = string.Format(StringTable.uk("", 6), StringTable.uk("", 0), StringTable.uk("", 4), StringTable.uk("", 4), StringTable.uk("", 8));
-						DatabaseHelper.dg(command, StringTable.uk("", 1), name);
-						DatabaseHelper.dg(command, StringTable.uk("", 8), (int)type);
-						DatabaseHelper.dg(command, StringTable.uk("", 6), value);
 					}
+					DatabaseHelper.dg(command, StringTable.uk("", 1), name);
+					DatabaseHelper.dg(command, StringTable.uk("", 8), (int)type);
+					DatabaseHelper.dg(command, StringTable.uk("", 6), value);
 					return command.ExecuteNonQuery() == 1;
 				}
 			}

@@ -127,9 +127,8 @@ class WhitelistRepository
                     });
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
-                        while (reader.HasRows)
+                        while (reader.Read())
                         {
-                            reader.Read();
                         }
                         result = reader.StepCount;
                     }

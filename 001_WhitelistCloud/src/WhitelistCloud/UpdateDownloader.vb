@@ -39,6 +39,7 @@ Public Class UpdateDownloader
 
         _client.CancelAsync()
         _manualResetEvent.WaitOne()
+        _client.Dispose()
         _client = Nothing
     End Sub
 
@@ -81,6 +82,9 @@ Public Class UpdateDownloader
         Catch ex As WebException
             DeveloperLog.LogError("ERROR: URL doesn't exist, malformed, no connectivity, etc. " + ex.Message)
             Return Nothing
+        Finally
+            _client.Dispose()
+            _client = Nothing
         End Try
 
         Return _file
@@ -91,9 +95,9 @@ Public Class UpdateDownloader
         _loadCompleted = True
         _isCanceled = args.Cancelled
         _loadException = args.[Error]
-        _manualResetEvent.[Set]()
 
         RemoveHandler _client.DownloadFileCompleted, New AsyncCompletedEventHandler(AddressOf DownloadFileCompleted)
+        _manualResetEvent.[Set]()
         DeveloperLog.LogDebug("DownloadFileCompleted:  {0}; {1}", _isCanceled, If(_loadException Is Nothing, "No exception", _loadException.Message))
     End Sub
 

@@ -243,7 +243,8 @@ namespace WhitelistCloud
 				{
 					RefreshEntryView(false);
 				}
-				WhitelistGrid.FirstDisplayedScrollingRowIndex = retryCount;
+				if (retryCount >= 0 && retryCount < WhitelistGrid.RowCount)
+					WhitelistGrid.FirstDisplayedScrollingRowIndex = retryCount;
 			}
 			RefreshLayout();
 		}
@@ -273,7 +274,7 @@ namespace WhitelistCloud
 					BeginInvoke(new MethodInvoker(request.BringToFrontIfReady));
 					if (IsListedRemotely(entry.GetFilePath(), entry.GetHash()))
 					{
-						while (true)
+						for (int attempt = 0; attempt < 300; attempt++)
 						{
 							using (FileEntry uploaded = LoadEntryFromDatabase(entry.GetHash(), (long)entry.GetFileSize()))
 							{

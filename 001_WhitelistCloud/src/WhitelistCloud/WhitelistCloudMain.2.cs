@@ -14,7 +14,7 @@ namespace WhitelistCloud
 			{
 				using (var connection = new System.Data.SqlClient.SqlConnection(ScanContext.bt))
 				{
-					using (var command = new System.Data.SqlClient.SqlCommand("DELETE FROM " + ScanContext.bu + " WHERE id=@entryId"))
+					using (var command = new System.Data.SqlClient.SqlCommand("UPDATE " + ScanContext.bu + " SET UserFalsePositive=@entryId WHERE FileHash=@id AND FileSize=@viren"))
 					{
 						command.Connection = connection;
 						connection.Open();

@@ -100,7 +100,7 @@ namespace WhitelistCloud
             }
         }
 
-        private void OnSearchKeyDown(object sender, KeyEventArgs e)
+        private void OnUserNameTextBoxKeyUp(object sender, KeyEventArgs e)
         {
             RefreshEntryGrid();
         }
@@ -144,7 +144,7 @@ namespace WhitelistCloud
             {
                 foreach (FileEntry oRule in ScanContext.Instance.GetEntries().ToList())
                 {
-                    WhitelistGrid.Rows.Add(new object[] { oRule.SourceName(), oRule.TargetName(), oRule.Label(), oRule.Notes(), Math.Round(oRule.ByteCount() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_TxtFilter")) + "0 MB", oRule.ByteCount(), GetVerdictText(oRule) });
+                    WhitelistGrid.Rows.Add(new object[] { oRule.SourceName(), oRule.TargetName(), oRule.Label(), oRule.Notes(), Math.Round(oRule.ByteCount() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.ByteCount(), GetVerdictText(oRule) });
                 }
             }
 
@@ -156,20 +156,8 @@ namespace WhitelistCloud
             //if it's the size tab get right sorting 
             if (e.Column.Index == 4)
             {
-
-                if (!isMonitoring)
-                {
-                    WhitelistGrid.Sort(WhitelistGrid.Columns[5], ListSortDirection.Ascending);
-                    isMonitoring = true;
-                    return;
-                }
-                else
-                {
-                    WhitelistGrid.Sort(WhitelistGrid.Columns[5], ListSortDirection.Descending);
-                    isMonitoring = false;
-                    return;
-                }
-
+                e.SortResult = Convert.ToInt64(WhitelistGrid.Rows[e.RowIndex1].Cells[5].Value).CompareTo(Convert.ToInt64(WhitelistGrid.Rows[e.RowIndex2].Cells[5].Value));
+                e.Handled = true;
             }
         }
 

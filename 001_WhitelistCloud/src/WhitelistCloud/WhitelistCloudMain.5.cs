@@ -250,7 +250,7 @@ namespace WhitelistCloud
                                 if (dRow == null)
                                 {
                                     firstFile = false;
-                                    return;
+                                    continue;
                                 }
 
                                 string verdict = GetVerdictText(dRow);

@@ -8,7 +8,7 @@ Public Class WhitelistItem
     Implements IDisposable
 
     Public Sub New(_TimeStamp As DateTime, _ValidFile As Integer, _TrustedFile As Integer, _SafeFile As Integer, _FileName As String, _FilePath As String, _FileHash As String, _FilePublisher As String, _FileSize As ULong, _SmartScreenResult As Integer, _Algorithm1Probability As Double, _Algorithm2Probability As Double, _Algorithm3Probability As Double, _VoodooAiComposite As Double, _User As String, _UserManuallyAllowed As Integer, _UserFalsePositive As Integer, _MachineID As Integer, _ManualVerdict As Integer, _ManualVerdictDate As DateTime, _MalwareAnalyst As String)
-        If IsNothing(_TimeStamp) Then
+        If _TimeStamp = Nothing Then
             Me.TimeStamp = DateTime.UtcNow
         Else
             Me.TimeStamp = _TimeStamp

@@ -131,6 +131,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub AFailedUpdateDownloadLeavesTheDownloaderReadyForTheNext()
+        Using downloader As New UpdateDownloader
+            Assert.Null(downloader.Download())
+            Assert.Null(downloader.Download())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TrayMenuSettingsShowsTheOptionsView()
         Using form As WhitelistCloud.WhitelistCloud = Window.Open()
             Window.Run(Window.Member(Of ToolStripMenuItem)(form, "ToolStripStartup"), "OnClick", EventArgs.Empty)
