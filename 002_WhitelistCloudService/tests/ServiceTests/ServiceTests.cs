@@ -86,7 +86,8 @@ namespace ServiceTests
         [Fact]
         public void AWhitelistItemAddedIsReadBackWithItsOwnValues()
         {
-            // The file's connection string is hidden (README): the path handed in carries it.
+            // The file's connection string is hidden (README): the path handed in carries it, unenlisted from the
+            // ambient transaction that the test runner's thread carries.
             string file = "Data Source=" + Path.Combine(folder, "whitelist.db") + ";Enlist=False";
             Assert.True(global::WhitelistCloudService.Storage.InitializeWhitelistFileSchema(file));
             var storage = new global::WhitelistCloudService.WhitelistStorage(file);
