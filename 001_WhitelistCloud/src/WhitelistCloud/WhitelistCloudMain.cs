@@ -134,7 +134,6 @@ namespace WhitelistCloud
     private AppSettings2 settingsCache = new AppSettings2();
     private bool isConnected;
     private Stopwatch uptimeStopwatch = new Stopwatch();
-    private bool isMonitoring = true;
     public WhitelistCloudMain()
     {
       this.InitializeControls();
