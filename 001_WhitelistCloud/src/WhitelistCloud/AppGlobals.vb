@@ -1,6 +1,6 @@
 Namespace WhitelistCloud
 ''' <summary>
-''' The client's globals; the window also reaches them as f (an Import alias in App.vbproj).
+''' The client's globals.
 ''' Members that carry the program's hidden text stay empty.
 ''' </summary>
 Public Module AppGlobals

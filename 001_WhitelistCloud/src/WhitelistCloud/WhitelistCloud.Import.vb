@@ -316,13 +316,13 @@ Partial Public Class WhitelistCloud
         Try
             If serviceClient.IsValidWindowsSystemFile(item.FilePath) Then
                 oResult = New WhitelistItem(DateTime.Now, 1, 1, 1, item.FileName, item.FilePath, item.FileHash, item.FilePublisher, item.FileSize, -1, -1, -1, -1, -1,
-                                            WCSettings.StringItem(f.ea), 0, 0, 0, 0, Nothing, Nothing)
+                                            WCSettings.StringItem(AppGlobals.ea), 0, 0, 0, 0, Nothing, Nothing)
             Else
                 Using oStored As WhitelistItem = ReadSingleDataByScan(item.FileHash, CLng(item.FileSize))
                     If Not IsNothing(oStored) Then
                         oResult = New WhitelistItem(oStored.TimeStamp, oStored.ValidFile, oStored.TrustedFile, oStored.SafeFile, item.FileName, item.FilePath, oStored.FileHash,
                                                     oStored.FilePublisher, oStored.FileSize, oStored.SmartScreenResult, oStored.Algorithm1Probability, oStored.Algorithm2Probability,
-                                                    oStored.Algorithm3Probability, oStored.VoodooAiComposite, WCSettings.StringItem(f.ea), item.UserManuallyAllowed,
+                                                    oStored.Algorithm3Probability, oStored.VoodooAiComposite, WCSettings.StringItem(AppGlobals.ea), item.UserManuallyAllowed,
                                                     item.UserFalsePositive, oStored.MachineID, oStored.ManualVerdict, oStored.ManualVerdictDate, oStored.MalwareAnalyst)
                     End If
                 End Using

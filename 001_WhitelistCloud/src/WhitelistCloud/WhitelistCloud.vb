@@ -152,13 +152,13 @@ Partial Public Class WhitelistCloud
 
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
-        If WCSettings.BooleanItem(f.dz) = True Then
-            WCSettings.StringItem(f.ea) = System.Environment.MachineName
+        If WCSettings.BooleanItem(AppGlobals.dz) = True Then
+            WCSettings.StringItem(AppGlobals.ea) = System.Environment.MachineName
 
-            WCSettings.StringItem(f.eb) = HardwareFingerPrint.Value()
+            WCSettings.StringItem(AppGlobals.eb) = HardwareFingerPrint.Value()
 
-            LabelUpdateCoreVersionTitle.Text = f.t + WCSettings.StringItem(f.t)
-            LabelUpdateReleaseDateTitle.Text = f.t + WCSettings.StringItem(f.x)
+            LabelUpdateCoreVersionTitle.Text = AppGlobals.t + WCSettings.StringItem(AppGlobals.t)
+            LabelUpdateReleaseDateTitle.Text = AppGlobals.t + WCSettings.StringItem(AppGlobals.x)
 
 
             Dim workingRectangle As Rectangle = Screen.GetWorkingArea(New Point())
@@ -174,7 +174,7 @@ Partial Public Class WhitelistCloud
             ButtonInstallService.Enabled = False
             LabelOptionsServiceStatus.Enabled = False
 
-            ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml(f.by)
+            ButtonOptionsInstallService.ForeColor = ColorTranslator.FromHtml(AppGlobals.by)
 
             PanelOptions3.BringToFront()
 
@@ -246,11 +246,11 @@ Partial Public Class WhitelistCloud
             End Using
 
 
-            serviceClient.UpdateSettings(CStr(WCSettings.BooleanItem(f.fi)) + f.gk + WCSettings.StringItem(f.cm))
+            serviceClient.UpdateSettings(CStr(WCSettings.BooleanItem(AppGlobals.fi)) + AppGlobals.gk + WCSettings.StringItem(AppGlobals.cm))
 
-            DeveloperLog.LogInfo(f.gl + productVersion + f.gq)
+            DeveloperLog.LogInfo(AppGlobals.gl + productVersion + AppGlobals.gq)
 
-            ButtonOptionsUninstallService.Text = String.Format(f.ie, productVersion)
+            ButtonOptionsUninstallService.Text = String.Format(AppGlobals.ie, productVersion)
 
             Dim commands As String() = System.Environment.GetCommandLineArgs
 
@@ -259,15 +259,15 @@ Partial Public Class WhitelistCloud
             End If
 
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show(f.ip + ex.Message + f.gk + ex.StackTrace + f.gm)
+            System.Windows.Forms.MessageBox.Show(AppGlobals.ip + ex.Message + AppGlobals.gk + ex.StackTrace + AppGlobals.gm)
 
-            DeveloperLog.LogError(f.in + ex.Message + f.gx + ex.StackTrace)
+            DeveloperLog.LogError(AppGlobals.in + ex.Message + AppGlobals.gx + ex.StackTrace)
             System.Environment.[Exit](-1)
         End Try
 
         If System.IO.File.Exists(AppGlobals.WhitelistFilePath) = False Then
             If Storage.InitializeWhitelistFileSchema(AppGlobals.WhitelistFilePath) = False Then
-                DeveloperLog.LogInfo(f.ir)
+                DeveloperLog.LogInfo(AppGlobals.ir)
             End If
         End If
 
@@ -277,7 +277,7 @@ Partial Public Class WhitelistCloud
     Private Sub WhitelistCloud_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
 
-        If WCSettings.BooleanItem(f.fr) = True Then
+        If WCSettings.BooleanItem(AppGlobals.fr) = True Then
 
             ShowMainWindow()
 
@@ -307,9 +307,9 @@ Partial Public Class WhitelistCloud
             TimerDebug.Enabled = True
         End If
 
-        WCSettings.StringItem(f.ea) = System.Environment.MachineName
+        WCSettings.StringItem(AppGlobals.ea) = System.Environment.MachineName
 
-        WCSettings.StringItem(f.eb) = HardwareFingerPrint.Value()
+        WCSettings.StringItem(AppGlobals.eb) = HardwareFingerPrint.Value()
         monitoringState = True
 
     End Sub
@@ -351,7 +351,7 @@ Partial Public Class WhitelistCloud
             Me.NotifyIcon1.Dispose()
 
         Catch ex As Exception
-            DeveloperLog.LogError(f.ik + ex.Message + f.gx + ex.StackTrace)
+            DeveloperLog.LogError(AppGlobals.ik + ex.Message + AppGlobals.gx + ex.StackTrace)
             System.Environment.[Exit](-1)
         End Try
     End Sub
@@ -379,12 +379,12 @@ Partial Public Class WhitelistCloud
         End If
 
 
-        If MessageBox.Show(f.gp, f.ic, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> System.Windows.Forms.DialogResult.Yes Then
+        If MessageBox.Show(AppGlobals.gp, AppGlobals.ic, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> System.Windows.Forms.DialogResult.Yes Then
             Return
         End If
 
 
-        WCSettings.BooleanItem(f.fj) = False
+        WCSettings.BooleanItem(AppGlobals.fj) = False
 
         OptionCheckboxMinimizeToTray.Checked = False
     End Sub
@@ -395,22 +395,22 @@ Partial Public Class WhitelistCloud
         firewallManager = CreateObject(AppGlobals.FirewallManagerProgId)
 
         If firewallManager.LocalPolicy.CurrentProfile.FirewallEnabled = True Then
-            LabelUpdateLastChecked.Text = f.ha
-            LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.cd)
+            LabelUpdateLastChecked.Text = AppGlobals.ha
+            LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(AppGlobals.cd)
             Return
         End If
 
-        LabelUpdateLastChecked.Text = f.jt
-        LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.ld)
+        LabelUpdateLastChecked.Text = AppGlobals.jt
+        LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(AppGlobals.ld)
 
-        If WCSettings.BooleanItem(f.fi) = True Then
+        If WCSettings.BooleanItem(AppGlobals.fi) = True Then
 
-            If MessageBox.Show(f.gt, f.gx, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = System.Windows.Forms.DialogResult.Yes Then
+            If MessageBox.Show(AppGlobals.gt, AppGlobals.gx, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = System.Windows.Forms.DialogResult.Yes Then
 
                 serviceClient.EnableWindowsFirewall()
 
-                LabelUpdateLastChecked.Text = f.ma
-                LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(f.bv)
+                LabelUpdateLastChecked.Text = AppGlobals.ma
+                LabelUpdateLastChecked.ForeColor = ColorTranslator.FromHtml(AppGlobals.bv)
             End If
 
         End If
@@ -426,7 +426,7 @@ Partial Public Class WhitelistCloud
         End If
 
 
-        If WCSettings.IntegerItem(f.eg) = 0 Then
+        If WCSettings.IntegerItem(AppGlobals.eg) = 0 Then
             DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
         Else
             DataGridViewSearch.Sort(Me.DataGridViewSearch.Columns(6), System.ComponentModel.ListSortDirection.Ascending)
