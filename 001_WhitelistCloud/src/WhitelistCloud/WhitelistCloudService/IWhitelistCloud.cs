@@ -1,3 +1,5 @@
+#pragma warning disable 1591
+
 using System;
 using System.ServiceModel;
 using System.Threading.Tasks;
@@ -9,8 +11,9 @@ namespace WhitelistCloud.WhitelistCloudService
     /// config. Renaming it here without changing the config leaves the channel factory unable to
     /// find its endpoint.
     /// </summary>
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")]
     [ServiceContractAttribute(ConfigurationName = "WhitelistCloudService.IWhitelistCloud")]
-    public partial interface IWhitelistCloud
+    public interface IWhitelistCloud
     {
         /// <summary>
         /// Parameter names such as Exited, Source and Destination become element names in the
@@ -110,3 +113,5 @@ namespace WhitelistCloud.WhitelistCloudService
         Task<bool> IsValidWindowsSystemFileAsync(string filePath);
     }
 }
+
+#pragma warning restore 1591
