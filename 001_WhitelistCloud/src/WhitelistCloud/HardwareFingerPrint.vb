@@ -70,16 +70,16 @@ Partial Public Class HardwareFingerPrint
                                        ByVal propertyString As String,
                                        ByVal [property] As String) As String
 
-        Dim array As String = String.Empty
+        Dim result As String = String.Empty
 
         Using mc As New System.Management.ManagementClass(path)
 
             Dim moc As System.Management.ManagementObjectCollection = mc.GetInstances()
             For Each mo As System.Management.ManagementObject In moc
                 If mo([property]).ToString() = ak.pi("", 0) Then
-                    If array = "" Then
+                    If result = "" Then
                         Try
-                            array =
+                            result =
                                 mo(propertyString).ToString()
                         Catch
                         End Try
@@ -87,7 +87,7 @@ Partial Public Class HardwareFingerPrint
                 End If
             Next
 
-            Return array
+            Return result
         End Using
 
     End Function
@@ -98,20 +98,20 @@ Partial Public Class HardwareFingerPrint
     Private Shared Function GetManagementValue(ByVal path As String,
                                ByVal [property] As String) As String
 
-        Dim array As String = String.Empty
+        Dim result As String = String.Empty
 
         Using mc As New ManagementClass(path)
             Dim moc As ManagementObjectCollection = mc.GetInstances()
 
             For Each mo As ManagementObject In moc
-                If (array = "") Then
+                If (result = "") Then
                     Try
-                        array = String.Format(ak.pi("", 0), mo([property]))
+                        result = String.Format(ak.pi("", 0), mo([property]))
                     Catch
                     End Try
                 End If
             Next
-            Return array
+            Return result
         End Using
     End Function
 

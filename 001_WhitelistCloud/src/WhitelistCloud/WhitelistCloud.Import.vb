@@ -6,9 +6,9 @@ Partial Public Class WhitelistCloud
     ''' Adds a new file via drag-and-drop.
     ''' </summary>
     ''' <param name="sFileName">Complete path of file to be added.</param>
-    ''' <param name="iListMode">The list the file will be added to.</param>
+    ''' <param name="iFileCount">The number of files being imported.</param>
     ''' <returns>True if the file was added or its type is not supported. False otherwise.</returns>
-    Private Async Function AddFileFromDragDrop(sFileName As String, iListMode As Integer) As Task(Of Boolean)
+    Private Async Function AddFileFromDragDrop(sFileName As String, iFileCount As Integer) As Task(Of Boolean)
 
         ' variables
         Dim bResult As Boolean ' result of the operation
@@ -37,7 +37,7 @@ Partial Public Class WhitelistCloud
                                                          sHash = Crypto.GetSHA256(sFileName)
 
                                                          ' create and add item
-                                                         oOpResult = AddWhitelistItem(New WhitelistItem(Nothing, Nothing, Nothing, Nothing, sShortName, sFileName, sHash, Nothing, CULng(lFileSize), Nothing, Nothing, Nothing, Nothing, Nothing, AppGlobals.DefaultFileStatus, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing), iListMode)
+                                                         oOpResult = AddWhitelistItem(New WhitelistItem(Nothing, Nothing, Nothing, Nothing, sShortName, sFileName, sHash, Nothing, CULng(lFileSize), Nothing, Nothing, Nothing, Nothing, Nothing, AppGlobals.DefaultFileStatus, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing), iFileCount)
 
                                                          ' verify result
                                                          If Not IsNothing(oOpResult) Then ' the file was added successfully
@@ -82,11 +82,11 @@ Partial Public Class WhitelistCloud
     End Function
 
     ''' <summary>
-    ''' Imports a file passed to the application into the given list.
+    ''' Imports a file passed to the application.
     ''' </summary>
     ''' <param name="sFilePath">Complete path of file to be added.</param>
-    ''' <param name="iListMode">Selected list.</param>
-    Private Async Function ImportFileFromArgument(sFilePath As String, iListMode As Integer) As Task
+    ''' <param name="iFileCount">The number of files being imported.</param>
+    Private Async Function ImportFileFromArgument(sFilePath As String, iFileCount As Integer) As Task
 
         ' variables
         Dim bResult As Boolean ' result of the operation
@@ -126,7 +126,7 @@ Partial Public Class WhitelistCloud
                 Try
 
                     ' verify file existance
-                    If System.IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iListMode)
+                    If System.IO.File.Exists(sFilePath) Then bResult = Await AddFileFromDragDrop(sFilePath, iFileCount)
 
                 Catch ex As Exception
 
@@ -311,7 +311,7 @@ Partial Public Class WhitelistCloud
     ''' Looks up a file's verdict (a Windows system file, or the whitelist database) and keeps it in the local whitelist.
     ''' </summary>
     ''' <returns>The item with its verdict, or Nothing when none can be had.</returns>
-    Private Function AddWhitelistItem(item As WhitelistItem, iListMode As Integer) As WhitelistItem
+    Private Function AddWhitelistItem(item As WhitelistItem, iFileCount As Integer) As WhitelistItem
         Dim oResult As WhitelistItem = Nothing
         Try
             If serviceClient.IsValidWindowsSystemFile(item.FilePath) Then

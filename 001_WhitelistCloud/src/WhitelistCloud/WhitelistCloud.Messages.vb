@@ -37,7 +37,7 @@ Partial Public Class WhitelistCloud
         LabelStop.Text = Tx(67) & Math.Round(AppGlobals.MaxFileSize / 1024 ^ 2, 0) & Tx(70)
     End Sub
 
-    Private Sub le()
+    Private Sub ShowDroppedFileSizeError()
         LabelStop.Text = Tx(68) & Math.Round(AppGlobals.MaxFileSize / 1024 ^ 2, 0) & Tx(63)
     End Sub
 
