@@ -36,33 +36,33 @@ Partial Public Class HardwareFingerPrint
     End Function
 
     Private Shared Function GetFingerPrint(ByVal buffer As Byte()) As String
-        Dim b1 As Integer
-        Dim b2 As Integer
+        Dim index As Integer
+        Dim byteValue As Integer
         Dim length As Integer
         Dim hexString As String = String.Empty
         length = buffer.Length - 1
-        For b1 = 0 To length
-            b2 = CInt(buffer(b1))
-            Dim l1 As Integer = b2 And &HF
-            Dim l2 As Integer = b2 >> 4 And &HF
+        For index = 0 To length
+            byteValue = buffer(index)
+            Dim lowNibble As Integer = byteValue And &HF
+            Dim highNibble As Integer = byteValue >> 4 And &HF
 
-            If (l2 > 9) Then
-                hexString += (ChrW(l2 - 10 + 65)).ToString()
+            If (highNibble > 9) Then
+                hexString += (ChrW(highNibble - 10 + 65)).ToString()
             Else
-                hexString += l2.ToString()
+                hexString += highNibble.ToString()
             End If
 
-            If (l1 > 9) Then
-                hexString += (ChrW(l1 - 10 + 65)).ToString()
+            If (lowNibble > 9) Then
+                hexString += (ChrW(lowNibble - 10 + 65)).ToString()
             Else
-                hexString += l1.ToString()
+                hexString += lowNibble.ToString()
             End If
 
-            If ((b1 + 1) <> buffer.Length AndAlso (b1 + 1) Mod 2 = 0) Then
+            If ((index + 1) <> buffer.Length AndAlso (index + 1) Mod 2 = 0) Then
                 hexString += ak.pi("", 7)
             End If
 
-        Next b1
+        Next index
         Return hexString
     End Function
 
@@ -119,22 +119,22 @@ Partial Public Class HardwareFingerPrint
     ''' This method will collects informations about the Hardware.
     ''' </summary>
     Private Shared Function GetManagementValue() As String
-        Dim k As String = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
-        If k = "" Then
-            k = GetManagementValue(ak.pi("", 3), ak.pi("", 1))
+        Dim hardwareValue As String = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
+        If hardwareValue = "" Then
+            hardwareValue = GetManagementValue(ak.pi("", 3), ak.pi("", 1))
 
-            If k = "" Then
-                k = GetManagementValue(ak.pi("", 7), ak.pi("", 6))
+            If hardwareValue = "" Then
+                hardwareValue = GetManagementValue(ak.pi("", 7), ak.pi("", 6))
 
-                If k = "" Then
-                    k = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
+                If hardwareValue = "" Then
+                    hardwareValue = GetManagementValue(ak.pi("", 8), ak.pi("", 5))
                 End If
 
-                k = k + GetManagementValue(ak.pi("", 5), ak.pi("", 2))
+                hardwareValue = hardwareValue + GetManagementValue(ak.pi("", 5), ak.pi("", 2))
             End If
         End If
 
-        Return k
+        Return hardwareValue
     End Function
 
     Private Shared Function GetMB() As String

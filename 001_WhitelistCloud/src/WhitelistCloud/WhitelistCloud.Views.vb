@@ -449,10 +449,10 @@ Partial Public Class WhitelistCloud
     End Sub
 
     Private Sub ShowRowDetails(row As DataGridViewRow)
-        Dim flag As Integer = If(CStr(row.Cells(6).Value) = Tx(7), -1, 1)
-        ListView_SelectedIndexChanged(New WhitelistItem(DateTime.Now, 1, 0, If(flag = -1, 0, 1), CStr(row.Cells(0).Value), CStr(row.Cells(1).Value),
+        Dim userFalsePositive As Integer = If(CStr(row.Cells(6).Value) = Tx(7), -1, 1)
+        ListView_SelectedIndexChanged(New WhitelistItem(DateTime.Now, 1, 0, If(userFalsePositive = -1, 0, 1), CStr(row.Cells(0).Value), CStr(row.Cells(1).Value),
                                                         CStr(row.Cells(2).Value), CStr(row.Cells(3).Value), CULng(row.Cells(5).Value), -1, -1, -1, -1, -1,
-                                                        WCSettings.StringItem(AppGlobals.ea), flag, flag, 0, 0, Nothing, Nothing))
+                                                        WCSettings.StringItem(AppGlobals.ea), userFalsePositive, userFalsePositive, 0, 0, Nothing, Nothing))
     End Sub
 
     ''' <summary>
