@@ -8,320 +8,320 @@ using System.Runtime.Serialization;
 [DataContract]
 internal class FileRecord : IDisposable
 {
-	private DateTime startTime;
-	private int sequence;
-	private int channelId;
-	private int priority;
-	private string sourceName;
-	private string targetName;
-	private string label;
-	private string notes;
-	private ulong byteCount;
-	private int errorCount;
-	private double minValue;
-	private double maxValue;
-	private double average;
-	private double deviation;
-	private string unit;
-	private int width;
-	private int height;
-	private int depth;
-	private int level;
-	private DateTime endTime;
-	private string comment;
+	private DateTime timeStamp;
+	private int validFile;
+	private int trustedFile;
+	private int safeFile;
+	private string fileName;
+	private string filePath;
+	private string fileHash;
+	private string filePublisher;
+	private ulong fileSize;
+	private int smartScreenResult;
+	private double algorithm1Probability;
+	private double algorithm2Probability;
+	private double algorithm3Probability;
+	private double voodooAiComposite;
+	private string user;
+	private int userManuallyAllowed;
+	private int userFalsePositive;
+	private int machineId;
+	private int manualVerdict;
+	private DateTime manualVerdictDate;
+	private string malwareAnalyst;
 	private bool disposed;
 
 	/// <summary>
 	/// A null text argument is stored as an empty string, so after construction none of the six
 	/// text fields is null. Numbers and times are stored as given.
 	/// </summary>
-	internal FileRecord( DateTime startTime, int sequence, int channelId, int priority, string sourceName, string targetName, string label, string notes, ulong byteCount, int errorCount, double minValue, double maxValue, double average, double deviation, string unit, int width, int height, int depth, int level, DateTime endTime, string comment )
+	internal FileRecord( DateTime timeStamp, int validFile, int trustedFile, int safeFile, string fileName, string filePath, string fileHash, string filePublisher, ulong fileSize, int smartScreenResult, double algorithm1Probability, double algorithm2Probability, double algorithm3Probability, double voodooAiComposite, string user, int userManuallyAllowed, int userFalsePositive, int machineId, int manualVerdict, DateTime manualVerdictDate, string malwareAnalyst )
 	{
-		this.StartTime( startTime );
-		this.Sequence( sequence );
-		this.ChannelId( channelId );
-		this.Priority( priority );
-		if ( sourceName != null )
+		this.TimeStamp( timeStamp );
+		this.ValidFile( validFile );
+		this.TrustedFile( trustedFile );
+		this.SafeFile( safeFile );
+		if ( fileName != null )
 		{
-			this.SourceName( sourceName );
+			this.FileName( fileName );
 		}
 		else
 		{
-			this.SourceName( string.Empty );
+			this.FileName( string.Empty );
 		}
-		if ( targetName != null )
+		if ( filePath != null )
 		{
-			this.TargetName( targetName );
-		}
-		else
-		{
-			this.TargetName( string.Empty );
-		}
-		if ( label != null )
-		{
-			this.Label( label );
+			this.FilePath( filePath );
 		}
 		else
 		{
-			this.Label( string.Empty );
+			this.FilePath( string.Empty );
 		}
-		if ( notes != null )
+		if ( fileHash != null )
 		{
-			this.Notes( notes );
-		}
-		else
-		{
-			this.Notes( string.Empty );
-		}
-		this.ByteCount( byteCount );
-		this.ErrorCount( errorCount );
-		this.MinValue( minValue );
-		this.MaxValue( maxValue );
-		this.Average( average );
-		this.Deviation( deviation );
-		if ( unit != null )
-		{
-			this.Unit( unit );
+			this.FileHash( fileHash );
 		}
 		else
 		{
-			this.Unit( string.Empty );
+			this.FileHash( string.Empty );
 		}
-		this.Width( width );
-		this.Height( height );
-		this.Depth( depth );
-		this.Level( level );
-		this.EndTime( endTime );
-		if ( comment != null )
+		if ( filePublisher != null )
 		{
-			this.Comment( comment );
+			this.FilePublisher( filePublisher );
 		}
 		else
 		{
-			this.Comment( string.Empty );
+			this.FilePublisher( string.Empty );
+		}
+		this.FileSize( fileSize );
+		this.SmartScreenResult( smartScreenResult );
+		this.Algorithm1Probability( algorithm1Probability );
+		this.Algorithm2Probability( algorithm2Probability );
+		this.Algorithm3Probability( algorithm3Probability );
+		this.VoodooAiComposite( voodooAiComposite );
+		if ( user != null )
+		{
+			this.User( user );
+		}
+		else
+		{
+			this.User( string.Empty );
+		}
+		this.UserManuallyAllowed( userManuallyAllowed );
+		this.UserFalsePositive( userFalsePositive );
+		this.MachineID( machineId );
+		this.ManualVerdict( manualVerdict );
+		this.ManualVerdictDate( manualVerdictDate );
+		if ( malwareAnalyst != null )
+		{
+			this.MalwareAnalyst( malwareAnalyst );
+		}
+		else
+		{
+			this.MalwareAnalyst( string.Empty );
 		}
 	}
 
-	internal DateTime StartTime()
+	internal DateTime TimeStamp()
 	{
-		return this.startTime;
+		return this.timeStamp;
 	}
 
 	/// <summary>
-	/// Start time, end time and unit have private setters, so they cannot change once the
+	/// Time stamp, manual verdict date and user have private setters, so they cannot change once the
 	/// constructor has run.
 	/// </summary>
-	private void StartTime( DateTime value )
+	private void TimeStamp( DateTime value )
 	{
-		this.startTime = value;
+		this.timeStamp = value;
 	}
 
-	internal int Sequence()
+	internal int ValidFile()
 	{
-		return this.sequence;
+		return this.validFile;
 	}
 
-	internal void Sequence( int value )
+	internal void ValidFile( int value )
 	{
-		this.sequence = value;
+		this.validFile = value;
 	}
 
-	internal int ChannelId()
+	internal int TrustedFile()
 	{
-		return this.channelId;
+		return this.trustedFile;
 	}
 
-	internal void ChannelId( int value )
+	internal void TrustedFile( int value )
 	{
-		this.channelId = value;
+		this.trustedFile = value;
 	}
 
-	internal int Priority()
+	internal int SafeFile()
 	{
-		return this.priority;
+		return this.safeFile;
 	}
 
-	internal void Priority( int value )
+	internal void SafeFile( int value )
 	{
-		this.priority = value;
+		this.safeFile = value;
 	}
 
-	internal string SourceName()
+	internal string FileName()
 	{
-		return this.sourceName;
+		return this.fileName;
 	}
 
 	/// <summary>
 	/// This and the other setters store the value unchanged, so a later call can put null into a
 	/// field the constructor had made non-null.
 	/// </summary>
-	internal void SourceName( string value )
+	internal void FileName( string value )
 	{
-		this.sourceName = value;
+		this.fileName = value;
 	}
 
-	internal string TargetName()
+	internal string FilePath()
 	{
-		return this.targetName;
+		return this.filePath;
 	}
 
-	internal void TargetName( string value )
+	internal void FilePath( string value )
 	{
-		this.targetName = value;
+		this.filePath = value;
 	}
 
-	internal string Label()
+	internal string FileHash()
 	{
-		return this.label;
+		return this.fileHash;
 	}
 
-	internal void Label( string value )
+	internal void FileHash( string value )
 	{
-		this.label = value;
+		this.fileHash = value;
 	}
 
-	public string Notes()
+	public string FilePublisher()
 	{
-		return this.notes;
+		return this.filePublisher;
 	}
 
 	/// <summary>
-	/// Notes and byte count can be read by any caller but written only from this assembly or from
+	/// File publisher and file size can be read by any caller but written only from this assembly or from
 	/// derived types.
 	/// </summary>
-	protected internal void Notes( string value )
+	protected internal void FilePublisher( string value )
 	{
-		this.notes = value;
+		this.filePublisher = value;
 	}
 
-	public ulong ByteCount()
+	public ulong FileSize()
 	{
-		return this.byteCount;
+		return this.fileSize;
 	}
 
-	protected internal void ByteCount( ulong value )
+	protected internal void FileSize( ulong value )
 	{
-		this.byteCount = value;
+		this.fileSize = value;
 	}
 
-	internal int ErrorCount()
+	internal int SmartScreenResult()
 	{
-		return this.errorCount;
+		return this.smartScreenResult;
 	}
 
-	internal void ErrorCount( int value )
+	internal void SmartScreenResult( int value )
 	{
-		this.errorCount = value;
+		this.smartScreenResult = value;
 	}
 
-	internal double MinValue()
+	internal double Algorithm1Probability()
 	{
-		return this.minValue;
+		return this.algorithm1Probability;
 	}
 
-	internal void MinValue( double value )
+	internal void Algorithm1Probability( double value )
 	{
-		this.minValue = value;
+		this.algorithm1Probability = value;
 	}
 
-	internal double MaxValue()
+	internal double Algorithm2Probability()
 	{
-		return this.maxValue;
+		return this.algorithm2Probability;
 	}
 
-	internal void MaxValue( double value )
+	internal void Algorithm2Probability( double value )
 	{
-		this.maxValue = value;
+		this.algorithm2Probability = value;
 	}
 
-	internal double Average()
+	internal double Algorithm3Probability()
 	{
-		return this.average;
+		return this.algorithm3Probability;
 	}
 
-	internal void Average( double value )
+	internal void Algorithm3Probability( double value )
 	{
-		this.average = value;
+		this.algorithm3Probability = value;
 	}
 
-	internal double Deviation()
+	internal double VoodooAiComposite()
 	{
-		return this.deviation;
+		return this.voodooAiComposite;
 	}
 
-	internal void Deviation( double value )
+	internal void VoodooAiComposite( double value )
 	{
-		this.deviation = value;
+		this.voodooAiComposite = value;
 	}
 
-	internal string Unit()
+	internal string User()
 	{
-		return this.unit;
+		return this.user;
 	}
 
-	private void Unit( string value )
+	private void User( string value )
 	{
-		this.unit = value;
+		this.user = value;
 	}
 
-	internal int Width()
+	internal int UserManuallyAllowed()
 	{
-		return this.width;
+		return this.userManuallyAllowed;
 	}
 
-	internal void Width( int value )
+	internal void UserManuallyAllowed( int value )
 	{
-		this.width = value;
+		this.userManuallyAllowed = value;
 	}
 
-	internal int Height()
+	internal int UserFalsePositive()
 	{
-		return this.height;
+		return this.userFalsePositive;
 	}
 
-	internal void Height( int value )
+	internal void UserFalsePositive( int value )
 	{
-		this.height = value;
+		this.userFalsePositive = value;
 	}
 
-	internal int Depth()
+	internal int MachineID()
 	{
-		return this.depth;
+		return this.machineId;
 	}
 
-	internal void Depth( int value )
+	internal void MachineID( int value )
 	{
-		this.depth = value;
+		this.machineId = value;
 	}
 
-	internal int Level()
+	internal int ManualVerdict()
 	{
-		return this.level;
+		return this.manualVerdict;
 	}
 
-	internal void Level( int value )
+	internal void ManualVerdict( int value )
 	{
-		this.level = value;
+		this.manualVerdict = value;
 	}
 
-	internal DateTime EndTime()
+	internal DateTime ManualVerdictDate()
 	{
-		return this.endTime;
+		return this.manualVerdictDate;
 	}
 
-	private void EndTime( DateTime value )
+	private void ManualVerdictDate( DateTime value )
 	{
-		this.endTime = value;
+		this.manualVerdictDate = value;
 	}
 
-	internal string Comment()
+	internal string MalwareAnalyst()
 	{
-		return this.comment;
+		return this.malwareAnalyst;
 	}
 
-	internal void Comment( string value )
+	internal void MalwareAnalyst( string value )
 	{
-		this.comment = value;
+		this.malwareAnalyst = value;
 	}
 
 	public void Dispose()

@@ -75,26 +75,26 @@ class WhitelistRepository
                         StringTable.uk("", 1)
                     });
                     DatabaseHelper.dg(command, StringTable.uk("", 2), DateTime.Now);
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ei());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ej());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ek());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.el());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), record.em());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), record.eo());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), (long)record.ep());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.eq());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.er());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.es());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.et());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.eu());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.ev());
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.ew());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.ex());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.ey());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ez());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.fa());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.fb());
+                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ValidFile());
+                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.TrustedFile());
+                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.SafeFile());
+                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.FileName());
+                    DatabaseHelper.dg(command, StringTable.uk("", 0), record.FilePath());
+                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.FileHash());
+                    DatabaseHelper.dg(command, StringTable.uk("", 6), record.FilePublisher());
+                    DatabaseHelper.dg(command, StringTable.uk("", 0), (long)record.FileSize());
+                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.SmartScreenResult());
+                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.Algorithm1Probability());
+                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.Algorithm2Probability());
+                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.Algorithm3Probability());
+                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.VoodooAiComposite());
+                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.User());
+                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.UserManuallyAllowed());
+                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.UserFalsePositive());
+                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.MachineID());
+                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ManualVerdict());
+                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ManualVerdictDate());
+                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.MalwareAnalyst());
                     result = (command.ExecuteNonQuery() == 1);
                 }
             }
@@ -153,8 +153,8 @@ class WhitelistRepository
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 2), StringTable.uk("", 0), StringTable.uk("", 7), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 7), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), (long)record.ep());
+                    DatabaseHelper.dg(command, StringTable.uk("", 7), record.FileHash());
+                    DatabaseHelper.dg(command, StringTable.uk("", 6), (long)record.FileSize());
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
                         while (reader.Read())
@@ -185,7 +185,7 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            if (Exists(record.en(), (long)record.ep()))
+            if (Exists(record.FileHash(), (long)record.FileSize()))
             {
                 using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
                 {
@@ -201,12 +201,12 @@ class WhitelistRepository
                             StringTable.uk("", 0),
                             StringTable.uk("", 3)
                         });
-                        DatabaseHelper.dg(command, StringTable.uk("", 2), record.ek());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), record.en());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), (long)record.ep());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.ev());
-                        DatabaseHelper.dg(command, StringTable.uk("", 1), record.ew());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.ex());
+                        DatabaseHelper.dg(command, StringTable.uk("", 2), record.SafeFile());
+                        DatabaseHelper.dg(command, StringTable.uk("", 8), record.FileHash());
+                        DatabaseHelper.dg(command, StringTable.uk("", 8), (long)record.FileSize());
+                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.User());
+                        DatabaseHelper.dg(command, StringTable.uk("", 1), record.UserManuallyAllowed());
+                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.UserFalsePositive());
                         result = (command.ExecuteNonQuery() == 1);
                     }
                 }
@@ -438,8 +438,8 @@ class WhitelistRepository
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 5), StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 1), (long)record.ep());
+                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.FileHash());
+                    DatabaseHelper.dg(command, StringTable.uk("", 1), (long)record.FileSize());
                     command.ExecuteNonQuery();
                 }
             }

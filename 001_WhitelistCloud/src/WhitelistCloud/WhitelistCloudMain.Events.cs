@@ -134,9 +134,9 @@ namespace WhitelistCloud
             {
                 foreach (FileEntry oRule in ScanContext.Instance.GetEntries().ToList())
                 {
-                    if (oRule.SourceName().ToLower().Contains(UserNameTextBox.Text.ToLower()))
+                    if (oRule.FileName().ToLower().Contains(UserNameTextBox.Text.ToLower()))
                     {
-                        WhitelistGrid.Rows.Add(new object[] { oRule.SourceName(), oRule.TargetName(), oRule.Label(), oRule.Notes(), Math.Round(oRule.ByteCount() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.ByteCount(), GetVerdictText(oRule) });
+                        WhitelistGrid.Rows.Add(new object[] { oRule.FileName(), oRule.FilePath(), oRule.FileHash(), oRule.FilePublisher(), Math.Round(oRule.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.FileSize(), GetVerdictText(oRule) });
                     }
                 }
             }
@@ -144,7 +144,7 @@ namespace WhitelistCloud
             {
                 foreach (FileEntry oRule in ScanContext.Instance.GetEntries().ToList())
                 {
-                    WhitelistGrid.Rows.Add(new object[] { oRule.SourceName(), oRule.TargetName(), oRule.Label(), oRule.Notes(), Math.Round(oRule.ByteCount() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.ByteCount(), GetVerdictText(oRule) });
+                    WhitelistGrid.Rows.Add(new object[] { oRule.FileName(), oRule.FilePath(), oRule.FileHash(), oRule.FilePublisher(), Math.Round(oRule.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.FileSize(), GetVerdictText(oRule) });
                 }
             }
 

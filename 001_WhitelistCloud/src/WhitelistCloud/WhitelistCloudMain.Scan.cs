@@ -18,9 +18,9 @@ namespace WhitelistCloud
 					{
 						command.Connection = connection;
 						connection.Open();
-						command.Parameters.AddWithValue("@entryId", record.Height());
-						command.Parameters.AddWithValue("@id", record.Label());
-						command.Parameters.AddWithValue("@viren", Convert.ToInt64(record.ByteCount()));
+						command.Parameters.AddWithValue("@entryId", record.UserFalsePositive());
+						command.Parameters.AddWithValue("@id", record.FileHash());
+						command.Parameters.AddWithValue("@viren", Convert.ToInt64(record.FileSize()));
 						command.ExecuteNonQuery();
 					}
 				}
@@ -333,8 +333,8 @@ namespace WhitelistCloud
 				else if (verdict == "HackTool" | verdict == "PUP" | verdict == "Malware")
 					include = true;
 				if (include)
-					this.WhitelistGrid.Rows.Add(new object[]{entry.SourceName(),entry.TargetName(), entry.Label(), entry.Notes(),
-						Math.Round(entry.ByteCount() / 1.048576e+06, 2).ToString("F2") + " MB", entry.ByteCount(),verdict});
+					this.WhitelistGrid.Rows.Add(new object[]{entry.FileName(),entry.FilePath(), entry.FileHash(), entry.FilePublisher(),
+						Math.Round(entry.FileSize() / 1.048576e+06, 2).ToString("F2") + " MB", entry.FileSize(),verdict});
 			}
 				
 			if (this.WhitelistGrid.Rows.Count > 11)
