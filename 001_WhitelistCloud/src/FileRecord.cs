@@ -326,14 +326,14 @@ internal class FileRecord : IDisposable
 
 	public void Dispose()
 	{
-		this.Dispose2( true );
+		this.Dispose( true );
 	}
 
 	/// <summary>
 	/// Only the first call flips the flag and later calls do nothing. No other state is released
 	/// here.
 	/// </summary>
-	protected virtual void Dispose2( bool disposing )
+	protected virtual void Dispose( bool disposing )
 	{
 		if ( !this.disposed )
 		{
