@@ -13,7 +13,7 @@ class WhitelistRepository
         this.databasePath = databasePath;
     }
 
-    internal bool Exists(string fileName, long fileSize)
+    internal bool Exists(string fileHash, long fileSize)
     {
         bool result = false;
         try
@@ -23,7 +23,7 @@ class WhitelistRepository
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 8), StringTable.uk("", 2), StringTable.uk("", 3), StringTable.uk("", 8));
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), fileName);
+                    DatabaseHelper.dg(command, StringTable.uk("", 8), fileHash);
                     DatabaseHelper.dg(command, StringTable.uk("", 1), fileSize);
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
@@ -226,25 +226,25 @@ class WhitelistRepository
 
     internal IList<FileRecord> LoadAll()
     {
-        int int1 = 0;
-        int int2 = 0;
-        int int3 = 0;
-        string string1 = string.Empty;
-        string string2 = string.Empty;
-        string string3 = string.Empty;
-        string string4 = string.Empty;
-        long size = 0L;
-        int int4 = 0;
-        double double1 = 0.0;
-        double double2 = 0.0;
-        double double3 = 0.0;
-        double double4 = 0.0;
-        string string5 = string.Empty;
-        int int5 = 0;
-        int int6 = 0;
-        int int7 = 0;
-        int int8 = 0;
-        DateTime dateTime = default(DateTime);
+        int validFile = 0;
+        int trustedFile = 0;
+        int safeFile = 0;
+        string fileName = string.Empty;
+        string filePath = string.Empty;
+        string fileHash = string.Empty;
+        string filePublisher = string.Empty;
+        long fileSize = 0L;
+        int smartScreenResult = 0;
+        double algorithm1Probability = 0.0;
+        double algorithm2Probability = 0.0;
+        double algorithm3Probability = 0.0;
+        double voodooAiComposite = 0.0;
+        string user = string.Empty;
+        int userManuallyAllowed = 0;
+        int userFalsePositive = 0;
+        int machineId = 0;
+        int manualVerdict = 0;
+        DateTime manualVerdictDate = default(DateTime);
         IList<FileRecord> result;
         try
         {
@@ -258,111 +258,111 @@ class WhitelistRepository
                     {
                         while (sqlReader.Read())
                         {
-                            DateTime dateTime2 = DateTime.Now;
+                            DateTime timeStamp = DateTime.Now;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                dateTime2 = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 0))), CultureInfo.InvariantCulture.DateTimeFormat);
+                                timeStamp = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 0))), CultureInfo.InvariantCulture.DateTimeFormat);
                             }
-                            int1 = 0;
+                            validFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 4))))
                             {
-                                int1 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
+                                validFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
                             }
-                            int2 = 0;
+                            trustedFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 1))))
                             {
-                                int2 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
+                                trustedFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
                             }
-                            int3 = 0;
+                            safeFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
-                                int3 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
+                                safeFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
                             }
-                            string1 = string.Empty;
+                            fileName = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                string1 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                fileName = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            string2 = string.Empty;
+                            filePath = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 5))))
                             {
-                                string2 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 7)));
+                                filePath = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 7)));
                             }
-                            string3 = string.Empty;
+                            fileHash = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 1))))
                             {
-                                string3 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                fileHash = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            string4 = string.Empty;
+                            filePublisher = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 2))))
                             {
-                                string4 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 8)));
+                                filePublisher = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 8)));
                             }
-                            size = 0L;
+                            fileSize = 0L;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 5))))
                             {
-                                size = sqlReader.GetInt64(sqlReader.GetOrdinal(StringTable.uk("", 8)));
+                                fileSize = sqlReader.GetInt64(sqlReader.GetOrdinal(StringTable.uk("", 8)));
                             }
-                            int4 = 0;
+                            smartScreenResult = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 0))))
                             {
-                                int4 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 7)));
+                                smartScreenResult = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 7)));
                             }
-                            double1 = 0.0;
+                            algorithm1Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                double1 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 8))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm1Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 8))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double2 = 0.0;
+                            algorithm2Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                double2 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm2Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double3 = 0.0;
+                            algorithm3Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 8))))
                             {
-                                double3 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 1))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm3Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 1))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double4 = 0.0;
+                            voodooAiComposite = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 8))))
                             {
-                                double4 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
+                                voodooAiComposite = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            string5 = string.Empty;
+                            user = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                string5 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                user = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            int5 = 0;
+                            userManuallyAllowed = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                int5 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
+                                userManuallyAllowed = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
                             }
-                            int6 = 0;
+                            userFalsePositive = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 0))))
                             {
-                                int6 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                userFalsePositive = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            int7 = 0;
+                            machineId = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 4))))
                             {
-                                int7 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 1)));
+                                machineId = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 1)));
                             }
-                            int8 = 0;
+                            manualVerdict = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
-                                int8 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                manualVerdict = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            dateTime = default(DateTime);
+                            manualVerdictDate = default(DateTime);
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 2))))
                             {
-                                dateTime = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 3))), CultureInfo.InvariantCulture.DateTimeFormat);
+                                manualVerdictDate = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 3))), CultureInfo.InvariantCulture.DateTimeFormat);
                             }
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
                                 sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 5)));
                             }
-                            FileRecord item = new FileRecord(dateTime2, int1, int2, int3, string1, string2, string3, string4, (ulong)size, int4, double1, double2, double3, double4, string5, int5, int6, int7, int8, dateTime, StringTable.uk("", 5));
+                            FileRecord item = new FileRecord(timeStamp, validFile, trustedFile, safeFile, fileName, filePath, fileHash, filePublisher, (ulong)fileSize, smartScreenResult, algorithm1Probability, algorithm2Probability, algorithm3Probability, voodooAiComposite, user, userManuallyAllowed, userFalsePositive, machineId, manualVerdict, manualVerdictDate, StringTable.uk("", 5));
                             list.Add(item);
                         }
                     }
