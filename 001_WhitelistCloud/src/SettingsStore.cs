@@ -25,12 +25,12 @@ internal class SettingsStore
 		try
 		{
 			StoredValue jsonSetting = null;
-			using (SQLiteConnection connection = DatabaseHelper.dj(databasePath))
+			using (SQLiteConnection connection = DatabaseHelper.GetConnection(databasePath))
 			{
 				using (SQLiteCommand command = new SQLiteCommand(connection))
 				{
 					command.CommandText = query;
-					DatabaseHelper.dg(command, StringTable.uk("", 1), name);
+					DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 1), name);
 					using (SQLiteDataReader reader = command.ExecuteReader())
 					{
 						if (reader.Read())
@@ -228,14 +228,14 @@ internal class SettingsStore
 	{
 		try
 		{
-			using (SQLiteConnection connection = DatabaseHelper.dj(databasePath))
+			using (SQLiteConnection connection = DatabaseHelper.GetConnection(databasePath))
 			{
 				using (SQLiteCommand command = new SQLiteCommand(connection))
 				{
 					if (Contains(name))
 					{
 						command.CommandText = string.Format(StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 7));
-						DatabaseHelper.dg(command, StringTable.uk("", 1), name);
+						DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 1), name);
 						return command.ExecuteNonQuery() == 1;
 					}
 					return false;
@@ -253,7 +253,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			using (SQLiteConnection connection = DatabaseHelper.dj(databasePath))
+			using (SQLiteConnection connection = DatabaseHelper.GetConnection(databasePath))
 			{
 				using (SQLiteCommand command = new SQLiteCommand(connection))
 				{
@@ -265,9 +265,9 @@ internal class SettingsStore
 					{
 						command.CommandText = string.Format(StringTable.uk("", 6), StringTable.uk("", 0), StringTable.uk("", 4), StringTable.uk("", 4), StringTable.uk("", 8));
 					}
-					DatabaseHelper.dg(command, StringTable.uk("", 1), name);
-					DatabaseHelper.dg(command, StringTable.uk("", 8), (int)type);
-					DatabaseHelper.dg(command, StringTable.uk("", 6), value);
+					DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 1), name);
+					DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 8), (int)type);
+					DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 6), value);
 					return command.ExecuteNonQuery() == 1;
 				}
 			}

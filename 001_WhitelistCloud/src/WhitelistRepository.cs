@@ -18,13 +18,13 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 8), StringTable.uk("", 2), StringTable.uk("", 3), StringTable.uk("", 8));
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), fileHash);
-                    DatabaseHelper.dg(command, StringTable.uk("", 1), fileSize);
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), fileHash);
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 1), fileSize);
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
                         result = reader.Read();
@@ -45,7 +45,7 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
@@ -74,27 +74,27 @@ class WhitelistRepository
                         StringTable.uk("", 0),
                         StringTable.uk("", 1)
                     });
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), DateTime.Now);
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ValidFile());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.TrustedFile());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.SafeFile());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.FileName());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), record.FilePath());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.FileHash());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), record.FilePublisher());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), (long)record.FileSize());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.SmartScreenResult());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.Algorithm1Probability());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.Algorithm2Probability());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.Algorithm3Probability());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.VoodooAiComposite());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.User());
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.UserManuallyAllowed());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.UserFalsePositive());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.MachineID());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ManualVerdict());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ManualVerdictDate());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.MalwareAnalyst());
+                    DatabaseHelper.SetDateTimeTypeCommandParameters(command, StringTable.uk("", 2), DateTime.Now);
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.ValidFile());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.TrustedFile());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SafeFile());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 2), record.FileName());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 0), record.FilePath());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.FileHash());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 6), record.FilePublisher());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 0), (long)record.FileSize());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SmartScreenResult());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.Algorithm1Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.Algorithm2Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 4), record.Algorithm3Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.VoodooAiComposite());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.User());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 3), record.UserManuallyAllowed());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 5), record.UserFalsePositive());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 8), record.MachineID());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.ManualVerdict());
+                    DatabaseHelper.SetDateTimeTypeCommandParameters(command, StringTable.uk("", 4), record.ManualVerdictDate());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.MalwareAnalyst());
                     result = (command.ExecuteNonQuery() == 1);
                 }
             }
@@ -112,7 +112,7 @@ class WhitelistRepository
         int result = 0;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
@@ -148,13 +148,13 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 2), StringTable.uk("", 0), StringTable.uk("", 7), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 7), record.FileHash());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), (long)record.FileSize());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 7), record.FileHash());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 6), (long)record.FileSize());
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
                         while (reader.Read())
@@ -187,7 +187,7 @@ class WhitelistRepository
         {
             if (Exists(record.FileHash(), (long)record.FileSize()))
             {
-                using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+                using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
                 {
                     using (SQLiteCommand command = new SQLiteCommand(connection))
                     {
@@ -201,12 +201,12 @@ class WhitelistRepository
                             StringTable.uk("", 0),
                             StringTable.uk("", 3)
                         });
-                        DatabaseHelper.dg(command, StringTable.uk("", 2), record.SafeFile());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), record.FileHash());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), (long)record.FileSize());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.User());
-                        DatabaseHelper.dg(command, StringTable.uk("", 1), record.UserManuallyAllowed());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.UserFalsePositive());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SafeFile());
+                        DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.FileHash());
+                        DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 8), (long)record.FileSize());
+                        DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 4), record.User());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 1), record.UserManuallyAllowed());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.UserFalsePositive());
                         result = (command.ExecuteNonQuery() == 1);
                     }
                 }
@@ -249,7 +249,7 @@ class WhitelistRepository
         try
         {
             IList<FileRecord> list = new List<FileRecord>();
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand sqlComm = new SQLiteCommand(connection))
                 {
@@ -407,7 +407,7 @@ class WhitelistRepository
                 dataTable.Columns.Add(StringTable.uk("", 4));
                 dataTable.Columns.Add(StringTable.uk("", 5));
                 dataTable.Columns.Add(StringTable.uk("", 0));
-                using (SQLiteConnection sqlConn = DatabaseHelper.dj(this.databasePath))
+                using (SQLiteConnection sqlConn = DatabaseHelper.GetConnection(this.databasePath))
                 {
                     using (SQLiteCommand sqlComm = new SQLiteCommand(sqlConn))
                     {
@@ -433,13 +433,13 @@ class WhitelistRepository
     {
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 5), StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.FileHash());
-                    DatabaseHelper.dg(command, StringTable.uk("", 1), (long)record.FileSize());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 3), record.FileHash());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 1), (long)record.FileSize());
                     command.ExecuteNonQuery();
                 }
             }
