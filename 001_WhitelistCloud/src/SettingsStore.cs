@@ -24,7 +24,7 @@ internal class SettingsStore
 		StoredValue result = default(StoredValue);
 		try
 		{
-			StoredValue jsonSetting = null;
+			StoredValue setting = null;
 			using (SQLiteConnection connection = DatabaseHelper.GetConnection(databasePath))
 			{
 				using (SQLiteCommand command = new SQLiteCommand(connection))
@@ -35,14 +35,14 @@ internal class SettingsStore
 					{
 						if (reader.Read())
 						{
-							jsonSetting = new StoredValue();
-							jsonSetting.ct((ValueKind)reader.GetInt32(reader.GetOrdinal(StringTable.uk("", 8))));
-							jsonSetting.ct(reader.GetString(reader.GetOrdinal(StringTable.uk("", 1))));
+							setting = new StoredValue();
+							setting.Kind((ValueKind)reader.GetInt32(reader.GetOrdinal(StringTable.uk("", 8))));
+							setting.Value(reader.GetString(reader.GetOrdinal(StringTable.uk("", 1))));
 						}
 					}
 				}
 			}
-			result = jsonSetting;
+			result = setting;
 		}
 		catch (SQLiteException e)
 		{
@@ -61,25 +61,25 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(key + StringTable.uk("", 2));
 			}
-			if (setting.ct() == ValueKind.cq)
+			if (setting.Kind() == ValueKind.String)
 			{
-				return setting.cu();
+				return setting.Value();
 			}
-			if (setting.ct() == ValueKind.cs)
+			if (setting.Kind() == ValueKind.Boolean)
 			{
-				return setting.cu().Equals(StringTable.uk("", 1));
+				return setting.Value().Equals(StringTable.uk("", 1));
 			}
-			if (setting.ct() == ValueKind.ct)
+			if (setting.Kind() == ValueKind.DateTime)
 			{
-				return new DateTime(long.Parse(setting.cu()));
+				return new DateTime(long.Parse(setting.Value()));
 			}
-			if (setting.ct() == ValueKind.cr)
+			if (setting.Kind() == ValueKind.Integer)
 			{
-				return int.Parse(setting.cu());
+				return int.Parse(setting.Value());
 			}
-			if (setting.ct() == ValueKind.cu)
+			if (setting.Kind() == ValueKind.Double)
 			{
-				return double.Parse(setting.cu(), System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
+				return double.Parse(setting.Value(), System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
 			}
 			throw new ArgumentException(key + StringTable.uk("", 4));
 		}
@@ -87,34 +87,34 @@ internal class SettingsStore
 		{
 			if (value is string)
 			{
-				Save(key, ValueKind.cq, (string)value);
+				Save(key, ValueKind.String, (string)value);
 				return;
 			}
 			if (value is bool)
 			{
-				Save(key, ValueKind.cs, Convert.ToBoolean(value) ? StringTable.uk("", 1) : StringTable.uk("", 6));
+				Save(key, ValueKind.Boolean, Convert.ToBoolean(value) ? StringTable.uk("", 1) : StringTable.uk("", 6));
 				return;
 			}
 			if (value is DateTime)
 			{
-				Save(key, ValueKind.ct, Convert.ToDateTime(value).Ticks.ToString(System.Globalization.CultureInfo.InvariantCulture));
+				Save(key, ValueKind.DateTime, Convert.ToDateTime(value).Ticks.ToString(System.Globalization.CultureInfo.InvariantCulture));
 				return;
 			}
 			if (value is int)
 			{
-				Save(key, ValueKind.cr, Convert.ToInt32(value).ToString(System.Globalization.CultureInfo.InvariantCulture));
+				Save(key, ValueKind.Integer, Convert.ToInt32(value).ToString(System.Globalization.CultureInfo.InvariantCulture));
 				return;
 			}
 			if (value is double)
 			{
-				Save(key, ValueKind.cu, Convert.ToDouble(value).ToString(System.Globalization.CultureInfo.InvariantCulture));
+				Save(key, ValueKind.Double, Convert.ToDouble(value).ToString(System.Globalization.CultureInfo.InvariantCulture));
 				return;
 			}
 			throw new ArgumentException(key + StringTable.uk("", 2));
 		}
 	}
 
-	internal string GetString2(string name)
+	internal string GetString(string name)
 	{
 		try
 		{
@@ -123,11 +123,11 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(name + StringTable.uk("", 8));
 			}
-			if (setting.ct() != ValueKind.cq)
+			if (setting.Kind() != ValueKind.String)
 			{
 				throw new ArgumentException(name + StringTable.uk("", 5));
 			}
-			return setting.cu();
+			return setting.Value();
 		}
 		catch (SQLiteException e)
 		{
@@ -145,11 +145,11 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(name + StringTable.uk("", 8));
 			}
-			if (setting.ct() != ValueKind.cr)
+			if (setting.Kind() != ValueKind.Integer)
 			{
 				throw new ArgumentException(name + StringTable.uk("", 1));
 			}
-			return int.Parse(setting.cu());
+			return int.Parse(setting.Value());
 		}
 		catch (SQLiteException e)
 		{
@@ -167,11 +167,11 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(name + StringTable.uk("", 2));
 			}
-			if (setting.ct() != ValueKind.ct)
+			if (setting.Kind() != ValueKind.DateTime)
 			{
 				throw new ArgumentException(name + StringTable.uk("", 3));
 			}
-			return new DateTime(long.Parse(setting.cu()));
+			return new DateTime(long.Parse(setting.Value()));
 		}
 		catch (SQLiteException e)
 		{
@@ -189,11 +189,11 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(name + StringTable.uk("", 4));
 			}
-			if (setting.ct() != ValueKind.cs)
+			if (setting.Kind() != ValueKind.Boolean)
 			{
 				throw new ArgumentException(name + StringTable.uk("", 6));
 			}
-			return setting.cu().Equals(StringTable.uk("", 0));
+			return setting.Value().Equals(StringTable.uk("", 0));
 		}
 		catch (SQLiteException e)
 		{
@@ -211,11 +211,11 @@ internal class SettingsStore
 			{
 				throw new ArgumentException(name + StringTable.uk("", 7));
 			}
-			if (setting.ct() != ValueKind.cu)
+			if (setting.Kind() != ValueKind.Double)
 			{
 				throw new ArgumentException(name + StringTable.uk("", 0));
 			}
-			return double.Parse(setting.cu(), System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
+			return double.Parse(setting.Value(), System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
 		}
 		catch (SQLiteException e)
 		{
@@ -283,7 +283,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			Save(name, ValueKind.cq, value);
+			Save(name, ValueKind.String, value);
 		}
 		catch (Exception e)
 		{
@@ -295,7 +295,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			Save(name, ValueKind.cr, value.ToString(System.Globalization.CultureInfo.InvariantCulture));
+			Save(name, ValueKind.Integer, value.ToString(System.Globalization.CultureInfo.InvariantCulture));
 		}
 		catch (Exception e)
 		{
@@ -307,7 +307,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			Save(name, ValueKind.cs, value ? StringTable.uk("", 6) : StringTable.uk("", 8));
+			Save(name, ValueKind.Boolean, value ? StringTable.uk("", 6) : StringTable.uk("", 8));
 		}
 		catch (Exception e)
 		{
@@ -319,7 +319,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			Save(name, ValueKind.ct, value.Ticks.ToString(System.Globalization.CultureInfo.InvariantCulture));
+			Save(name, ValueKind.DateTime, value.Ticks.ToString(System.Globalization.CultureInfo.InvariantCulture));
 		}
 		catch (Exception e)
 		{
@@ -331,7 +331,7 @@ internal class SettingsStore
 	{
 		try
 		{
-			Save(name, ValueKind.cu, value.ToString(System.Globalization.CultureInfo.InvariantCulture));
+			Save(name, ValueKind.Double, value.ToString(System.Globalization.CultureInfo.InvariantCulture));
 		}
 		catch (Exception e)
 		{
