@@ -34,7 +34,7 @@ namespace WhitelistCloud
                     ClearGrid();
                 }
 
-                clickCount = 2;
+                scanProgress = 2;
                 PrepareGrid();
                 if (count > 11)
                 {
@@ -79,12 +79,12 @@ namespace WhitelistCloud
                     {
                         if (SpeedLabel.Text == StringTable.GetString("", 8))
                         {
-                            cloudClient.CheckAddFirewallRule(lastResponse.GetFilePath());
+                            cloudClient.CheckAddFirewallRule(currentEntry.GetFilePath());
                         }
                     }
                     else if (SpeedLabel.Text == StringTable.GetString("", 1))
                     {
-                        cloudClient.CheckRemoveFirewallRule(lastResponse.GetFilePath());
+                        cloudClient.CheckRemoveFirewallRule(currentEntry.GetFilePath());
                     }
 
 

@@ -12,7 +12,7 @@ namespace WhitelistCloud
 	{
 		private void OnGridCellClick(object sender, DataGridViewCellMouseEventArgs args)
 		{
-			if (args.RowIndex == -1 || clickCount > 0)
+			if (args.RowIndex == -1 || scanProgress > 0)
 			{
 				return;
 			}
@@ -79,13 +79,13 @@ namespace WhitelistCloud
 				{
 					ManageButton.Text = StringTable.Get("", 2);
 					ManageButton.BackColor = ColorTranslator.FromHtml(StringTable.Get("", 6));
-					lastResponse = new FileEntry(DateTime.Now, 1, 0, 0, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, -1, -1, 0, 0, default(DateTime), null);
+					currentEntry = new FileEntry(DateTime.Now, 1, 0, 0, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, -1, -1, 0, 0, default(DateTime), null);
 				}
 				else
 				{
 					ManageButton.Text = StringTable.Get("", 6);
 					ManageButton.BackColor = ColorTranslator.FromHtml(StringTable.Get("", 3));
-					lastResponse = new FileEntry(DateTime.Now, 1, 0, 1, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, 1, 1, 0, 0, default(DateTime), null);
+					currentEntry = new FileEntry(DateTime.Now, 1, 0, 1, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, 1, 1, 0, 0, default(DateTime), null);
 				}
 				if (AppConfig.Database.IsWhitelisted(hash, fileSize))
 				{
@@ -98,7 +98,7 @@ namespace WhitelistCloud
 				MessageLabel.Visible = false;
 				DetailsPanel.BringToFront();
 				DetailsPanel.Focus();
-				retryCount = WhitelistGrid.FirstDisplayedScrollingRowIndex;
+				scrollRowIndex = WhitelistGrid.FirstDisplayedScrollingRowIndex;
 			}
 		}
 
@@ -167,13 +167,13 @@ namespace WhitelistCloud
 				{
 					ManageButton.Text = StringTable.Get("", 7);
 					ManageButton.BackColor = ColorTranslator.FromHtml(StringTable.Get("", 2));
-					lastResponse = new FileEntry(DateTime.Now, 1, 0, 0, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, -1, -1, 0, 0, default(DateTime), null);
+					currentEntry = new FileEntry(DateTime.Now, 1, 0, 0, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, -1, -1, 0, 0, default(DateTime), null);
 				}
 				else
 				{
 					ManageButton.Text = StringTable.Get("", 5);
 					ManageButton.BackColor = ColorTranslator.FromHtml(StringTable.Get("", 3));
-					lastResponse = new FileEntry(DateTime.Now, 1, 0, 1, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, 1, 1, 0, 0, default(DateTime), null);
+					currentEntry = new FileEntry(DateTime.Now, 1, 0, 1, fileName, filePath, hash, details, (ulong)fileSize, -1, -1.0, -1.0, -1.0, -1.0, AppConfig.MachineId, 1, 1, 0, 0, default(DateTime), null);
 				}
 				if (AppConfig.Database.IsWhitelisted(hash, fileSize))
 				{
@@ -211,7 +211,7 @@ namespace WhitelistCloud
 		{
 			DetailsPanel.SendToBack();
 			MessageLabel.Visible = false;
-			if (clickCount > 0)
+			if (scanProgress > 0)
 			{
 				return;
 			}
@@ -243,8 +243,8 @@ namespace WhitelistCloud
 				{
 					RefreshEntryView(false);
 				}
-				if (retryCount >= 0 && retryCount < WhitelistGrid.RowCount)
-					WhitelistGrid.FirstDisplayedScrollingRowIndex = retryCount;
+				if (scrollRowIndex >= 0 && scrollRowIndex < WhitelistGrid.RowCount)
+					WhitelistGrid.FirstDisplayedScrollingRowIndex = scrollRowIndex;
 			}
 			RefreshLayout();
 		}

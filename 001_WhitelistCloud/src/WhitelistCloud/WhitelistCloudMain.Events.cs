@@ -62,7 +62,7 @@ namespace WhitelistCloud
         #region "Conext Menu Events"
         private void OnClearRulesClick(object sender, EventArgs e)
         {
-            if (((System.Convert.ToBoolean(clickCount))))
+            if (((System.Convert.ToBoolean(scanProgress))))
                 return;
 
             //Are you sure? dialog
@@ -132,19 +132,19 @@ namespace WhitelistCloud
             WhitelistGrid.Rows.Clear();
             if (UserNameTextBox.Text.Length > 0)
             {
-                foreach (FileEntry oRule in ScanContext.Instance.GetEntries().ToList())
+                foreach (FileEntry entry in ScanContext.Instance.GetEntries().ToList())
                 {
-                    if (oRule.FileName().ToLower().Contains(UserNameTextBox.Text.ToLower()))
+                    if (entry.FileName().ToLower().Contains(UserNameTextBox.Text.ToLower()))
                     {
-                        WhitelistGrid.Rows.Add(new object[] { oRule.FileName(), oRule.FilePath(), oRule.FileHash(), oRule.FilePublisher(), Math.Round(oRule.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.FileSize(), GetVerdictText(oRule) });
+                        WhitelistGrid.Rows.Add(new object[] { entry.FileName(), entry.FilePath(), entry.FileHash(), entry.FilePublisher(), Math.Round(entry.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", entry.FileSize(), GetVerdictText(entry) });
                     }
                 }
             }
             else // == the default rows
             {
-                foreach (FileEntry oRule in ScanContext.Instance.GetEntries().ToList())
+                foreach (FileEntry entry in ScanContext.Instance.GetEntries().ToList())
                 {
-                    WhitelistGrid.Rows.Add(new object[] { oRule.FileName(), oRule.FilePath(), oRule.FileHash(), oRule.FilePublisher(), Math.Round(oRule.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", oRule.FileSize(), GetVerdictText(oRule) });
+                    WhitelistGrid.Rows.Add(new object[] { entry.FileName(), entry.FilePath(), entry.FileHash(), entry.FilePublisher(), Math.Round(entry.FileSize() / (double)(1024 * 1024), 2).ToString(Localization.GetString("Main_DgvGridSizeFormat")) + " MB", entry.FileSize(), GetVerdictText(entry) });
                 }
             }
 
@@ -215,18 +215,18 @@ namespace WhitelistCloud
         {
             //Unerline it
             WelcomeLabel.Font = new System.Drawing.Font(WelcomeLabel.Font, FontStyle.Regular);
-            WelcomeLabel.Text = string.Format(Localization.GetString("Main_LblActivMessage_NoUpdate"), machineKey);
+            WelcomeLabel.Text = string.Format(Localization.GetString("Main_LblActivMessage_NoUpdate"), productVersion);
         }
 
         private void OnLinkClick(object sender, MouseEventArgs e)
         {
             CheckForUpdates(true);
             WelcomeLabel.Font = new System.Drawing.Font(WelcomeLabel.Font, FontStyle.Regular);
-            if (!(isLocked))
+            if (!(updateAvailable))
             {
                 WelcomeLabel.Text = Localization.GetString("Main_LblActivMessage_OnlineUpdateInfo");
             }
-            isLocked = false;
+            updateAvailable = false;
         }
         #endregion
         #endregion
@@ -243,14 +243,14 @@ namespace WhitelistCloud
                     return;
 
                 System.Text.RegularExpressions.Regex rx = new System.Text.RegularExpressions.Regex(Localization.GetString("Main_HasUpdatedRX"));
-                string strUrl = new System.IO.StreamReader(((HttpWebResponse)((HttpWebRequest)WebRequest.Create(Localization.GetString("Main_HasUpdatedURL"))).GetResponse()).GetResponseStream()).ReadToEnd();
+                string remoteVersion = new System.IO.StreamReader(((HttpWebResponse)((HttpWebRequest)WebRequest.Create(Localization.GetString("Main_HasUpdatedURL"))).GetResponse()).GetResponseStream()).ReadToEnd();
 
-                decimal latestVersion = decimal.Parse(rx.Match(machineKey).Value, NumberFormatInfo.InvariantInfo);
-                decimal currentVersion = decimal.Parse(rx.Match(strUrl).Value, NumberFormatInfo.InvariantInfo);
+                decimal installedVersion = decimal.Parse(rx.Match(productVersion).Value, NumberFormatInfo.InvariantInfo);
+                decimal latestVersion = decimal.Parse(rx.Match(remoteVersion).Value, NumberFormatInfo.InvariantInfo);
 
-                isLocked = currentVersion > latestVersion;
+                updateAvailable = latestVersion > installedVersion;
 
-                if (isLocked && MessageBox.Show(Localization.GetString("Tray_NewVersion") + strUrl + Localization.GetString("Main_Update_Message1") + Environment.NewLine + Environment.NewLine + Localization.GetString("Main_Update_Message2"),
+                if (updateAvailable && MessageBox.Show(Localization.GetString("Tray_NewVersion") + remoteVersion + Localization.GetString("Main_Update_Message1") + Environment.NewLine + Environment.NewLine + Localization.GetString("Main_Update_Message2"),
                         Localization.GetString("Main_LblActivMessage_OnlineUpdateInfo"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.Yes)
                 {
                     StartRefresh();

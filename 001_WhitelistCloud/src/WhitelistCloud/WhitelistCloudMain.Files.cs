@@ -13,8 +13,8 @@ namespace WhitelistCloud
 
         private void RefreshCurrent()
         {
-            AppConfig.Database.Save(lastResponse);
-            DisplayEntry(lastResponse);
+            AppConfig.Database.Save(currentEntry);
+            DisplayEntry(currentEntry);
         }
 
         private async Task OpenFilesAsync()
@@ -73,7 +73,7 @@ namespace WhitelistCloud
                     if (fileCount != 1)
                         ResetGrid();
 
-                    clickCount = 2;
+                    scanProgress = 2;
 
                     StartLoading();
 
@@ -87,7 +87,7 @@ namespace WhitelistCloud
 
                     for (int i = 0; i < dosyalarArray.Length; i++)
                     {
-                        if (isAutoStart)
+                        if (scanCancelPending)
                             break;
                         try
                         {
@@ -152,7 +152,7 @@ namespace WhitelistCloud
                 }
             }
 
-            clickCount = 2;
+            scanProgress = 2;
 
             StartLoading();
 
@@ -231,7 +231,7 @@ namespace WhitelistCloud
                 {
                     string fileName = dndFilePaths[i];
 
-                    if (isAutoStart)
+                    if (scanCancelPending)
                         break;
 
                     try

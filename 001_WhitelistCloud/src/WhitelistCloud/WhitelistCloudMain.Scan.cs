@@ -35,14 +35,14 @@ namespace WhitelistCloud
 		{
 			this.HelpButton.Enabled = false;
 			this.HelpButton.Text = "Aborting...";
-			this.isAutoStart = true;
+			this.scanCancelPending = true;
 			if (this.SyncWorker.IsBusy)
 				this.SyncWorker.CancelAsync();
 		}
 
 		private void ResetScanButton()
 		{
-			this.isAutoStart = false;
+			this.scanCancelPending = false;
 			this.HelpButton.Text = "Cancel";
 			this.HelpButton.Enabled = false;
 		}
@@ -59,10 +59,10 @@ namespace WhitelistCloud
 
 		private void UpdateStatus(bool showAll, bool showResults)
 		{
-			if (this.uptimeStopwatch.IsRunning)
-				this.uptimeStopwatch.Stop();
+			if (this.scanStopwatch.IsRunning)
+				this.scanStopwatch.Stop();
 			this.EntryCountLabel.Text = "Scantime: " + ConfigStore.jo("EndTime").ToString();
-			ConfigStore.jk("ScanLength", Math.Round(this.uptimeStopwatch.Elapsed.TotalSeconds, 2));
+			ConfigStore.jk("ScanLength", Math.Round(this.scanStopwatch.Elapsed.TotalSeconds, 2));
 			this.ListCountLabel.Text = "Elapsed time: " + ConfigStore.jp("ScanLength").ToString() + " seconds";
 			if (ConfigStore.jm("ThreatsCount") == 0)
 			{
@@ -73,7 +73,7 @@ namespace WhitelistCloud
 				this.ProgressPanel.SendToBack();
 			this.HelpButton.Enabled = true;
 			this.HelpButton.Text = "Rescan";
-			this.isAutoStart = false;
+			this.scanCancelPending = false;
 			if (showResults)
 			{
 				if (this.WhitelistGrid.Rows.Count == 0)
@@ -95,11 +95,11 @@ namespace WhitelistCloud
 			}
 			this.SyncProgressBar.Visible = false;
 			this.SyncProgressBar.Value = 0;
-			this.clickCount = 0;
+			this.scanProgress = 0;
 			this.EnableDrops();
-			if (this.isExitRequested)
+			if (this.showAfterScan)
 			{
-				this.isExitRequested = false;
+				this.showAfterScan = false;
 				if (!this.Visible)
 					this.ShowWindow();
 			}
@@ -145,9 +145,9 @@ namespace WhitelistCloud
 		}
 		internal void StartScan(int mode)
 		{
-			if (this.SyncWorker.IsBusy | this.clickCount != 0)
+			if (this.SyncWorker.IsBusy | this.scanProgress != 0)
 				return;
-			this.clickCount = 1;
+			this.scanProgress = 1;
 			this.PrepareScan();
 			this.SyncWorker.RunWorkerAsync(mode);
 		}
@@ -155,7 +155,7 @@ namespace WhitelistCloud
 		private void ScanWorkerDoWork(object sender, System.ComponentModel.DoWorkEventArgs e)
 		{
 			ConfigStore.jk("StartTime", System.DateTime.Now);
-			this.uptimeStopwatch = Stopwatch.StartNew();
+			this.scanStopwatch = Stopwatch.StartNew();
 			int mode = 0;
 			if (e.Argument != null && e.Argument is int)
 				mode = Convert.ToInt32(e.Argument);
@@ -190,7 +190,7 @@ namespace WhitelistCloud
 
 		private void OnStartClick(object sender, EventArgs e)
 		{
-			if (this.clickCount == 2)
+			if (this.scanProgress == 2)
 				return;
 			this.pa();
 			this.ShowStartState();
@@ -198,21 +198,21 @@ namespace WhitelistCloud
 
 		private void OnListClick(object sender, EventArgs e)
 		{
-			if (this.clickCount == 2)
+			if (this.scanProgress == 2)
 				return;
 			this.ShowListState();
 		}
 
 		private void OnResultsClick(object sender, EventArgs e)
 		{
-			if (this.clickCount == 2)
+			if (this.scanProgress == 2)
 				return;
 			this.ShowEmptyState();
 		}
 
 		private void OnImportClick(object sender, EventArgs e)
 		{
-			if (this.clickCount == 2)
+			if (this.scanProgress == 2)
 				return;
 			this.ShowImportState();
 		}
@@ -236,7 +236,7 @@ namespace WhitelistCloud
 			this.LastUpdateLabel.ForeColor = System.Drawing.ColorTranslator.FromHtml("#666666");
 			this.NextSyncLabel.ForeColor = System.Drawing.ColorTranslator.FromHtml("#FFFFFF");
 			this.SetSearchHint("Scan");
-			if (this.clickCount > 0)
+			if (this.scanProgress > 0)
 			{
 				this.LoginPanel.Visible = false;
 				this.LoginPanel.BringToFront();
@@ -475,45 +475,45 @@ namespace WhitelistCloud
 
 		private void OnFormMouseDown(object sender, MouseEventArgs e)
 		{
-			this.isConnected = true;
-			this.refreshIntervalIndex = Cursor.Position.X - this.Left;
-			this.selectedIndex = Cursor.Position.Y - this.Top;
+			this.isDragging = true;
+			this.offsetX = Cursor.Position.X - this.Left;
+			this.offsetY = Cursor.Position.Y - this.Top;
 			this.Focus();
 		}
 
 		private void OnFormMouseMove(object sender, MouseEventArgs e)
 		{
-			if (!this.isConnected)
+			if (!this.isDragging)
 				return;
-			this.Top = Cursor.Position.Y - this.selectedIndex;
-			this.Left = Cursor.Position.X - this.refreshIntervalIndex;
+			this.Top = Cursor.Position.Y - this.offsetY;
+			this.Left = Cursor.Position.X - this.offsetX;
 		}
 
 		private void OnFormMouseUp(object sender, MouseEventArgs e)
 		{
-			this.isConnected = false;
+			this.isDragging = false;
 			this.SaveWindowPosition();
 		}
 
 		private void OnHeaderMouseDown(object sender, MouseEventArgs e)
 		{
-			this.isConnected = true;
-			this.refreshIntervalIndex = Cursor.Position.X - this.Left;
-			this.selectedIndex = Cursor.Position.Y - this.Top;
+			this.isDragging = true;
+			this.offsetX = Cursor.Position.X - this.Left;
+			this.offsetY = Cursor.Position.Y - this.Top;
 			this.Focus();
 		}
 
 		private void OnHeaderMouseMove(object sender, MouseEventArgs e)
 		{
-			if (!this.isConnected)
+			if (!this.isDragging)
 				return;
-			this.Top = Cursor.Position.Y - this.selectedIndex;
-			this.Left = Cursor.Position.X - this.refreshIntervalIndex;
+			this.Top = Cursor.Position.Y - this.offsetY;
+			this.Left = Cursor.Position.X - this.offsetX;
 		}
 
 		private void OnHeaderMouseUp(object sender, MouseEventArgs e)
 		{
-			this.isConnected = false;
+			this.isDragging = false;
 			this.SaveWindowPosition();
 		}
 		//Save the position of the form / Remember it for next start
@@ -532,7 +532,7 @@ namespace WhitelistCloud
 				this.OverviewPanel.Focus();
 			else if (this.viewMode == 2)
 			{
-				if (this.clickCount > 0)
+				if (this.scanProgress > 0)
 					this.WhitelistGrid.BringToFront();
 				this.WhitelistGrid.Focus();
 			}

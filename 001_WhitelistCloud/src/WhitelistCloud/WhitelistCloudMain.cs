@@ -19,8 +19,8 @@ namespace WhitelistCloud
 {
   public partial class WhitelistCloudMain : Form
   {
-    private int refreshIntervalIndex;
-    private int selectedIndex;
+    private int offsetX;
+    private int offsetY;
     private IContainer components;
     internal Button ToggleButton;
     internal Button ExitButton;
@@ -117,23 +117,23 @@ namespace WhitelistCloud
     internal ToolStripMenuItem AboutMenuItem;
     internal ToolStripSeparator TrayMenuSeparator;
     internal Label AboutLabel;
-    private bool isLocked = false;
+    private bool updateAvailable = false;
     private bool isSettingsSaved = false;
-    private int clickCount = 0;
-    private bool isAutoStart;
-    private bool isExitRequested;
+    private int scanProgress = 0;
+    private bool scanCancelPending;
+    private bool showAfterScan;
     private bool autoLoad;
     private bool isRefreshing = false;
     private int firstColumnWidth;
     private int gridContentWidth;
-    private int retryCount;
+    private int scrollRowIndex;
     private WhitelistCloudService.WhitelistCloudClient cloudClient = new WhitelistCloudService.WhitelistCloudClient();
-    private string machineKey = ServiceEndpoints.GetMachineKey();
-    private FileEntry lastResponse;
+    private string productVersion = ServiceEndpoints.GetProductVersion();
+    private FileEntry currentEntry;
     private int viewMode = 1;
     private AppSettings2 settingsCache = new AppSettings2();
-    private bool isConnected;
-    private Stopwatch uptimeStopwatch = new Stopwatch();
+    private bool isDragging;
+    private Stopwatch scanStopwatch = new Stopwatch();
     public WhitelistCloudMain()
     {
       this.InitializeControls();
@@ -167,7 +167,7 @@ namespace WhitelistCloud
         this.ProgressPanel.BringToFront();
         this.StatusMessageLabel.Text = (string) null;
         this.DisableFirewallMenuItem.Enabled = false;
-        this.isExitRequested = true;
+        this.showAfterScan = true;
         this.ConfirmFirewallDisable();
       }
       else
@@ -213,8 +213,8 @@ namespace WhitelistCloud
           }
         }
         this.cloudClient.UpdateSettings(Preferences.GetBool(StringTable.Get("", 6)).ToString() + StringTable.Get("", 0) + Preferences.GetString(StringTable.Get("", 5)));
-        DeveloperLog.LogInfo(StringTable.Get("", 5) + this.machineKey + StringTable.Get("", 1));
-        this.WelcomeLabel.Text = string.Format(StringTable.Get("", 7), this.machineKey);
+        DeveloperLog.LogInfo(StringTable.Get("", 5) + this.productVersion + StringTable.Get("", 1));
+        this.WelcomeLabel.Text = string.Format(StringTable.Get("", 7), this.productVersion);
         ReadOnlyCollection<string> readOnlyCollection = new ReadOnlyCollection<string>(Environment.GetCommandLineArgs());
         bool flag4 = readOnlyCollection.Count > 1 && File.Exists(readOnlyCollection[1]);
         if (flag4)
@@ -275,10 +275,10 @@ namespace WhitelistCloud
 
     private void OnTrayIconClick(object sender, MouseEventArgs e)
     {
-      bool flag = this.clickCount > 0;
+      bool flag = this.scanProgress > 0;
       if (flag)
       {
-        this.isExitRequested = true;
+        this.showAfterScan = true;
       }
       this.ToggleWindow();
     }
