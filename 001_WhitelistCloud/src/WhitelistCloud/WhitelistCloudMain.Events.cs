@@ -62,7 +62,7 @@ namespace WhitelistCloud
         #region "Conext Menu Events"
         private void OnClearRulesClick(object sender, EventArgs e)
         {
-            if (((System.Convert.ToBoolean(scanProgress))))
+            if (scanProgress != 0)
                 return;
 
             //Are you sure? dialog
@@ -222,7 +222,7 @@ namespace WhitelistCloud
         {
             CheckForUpdates(true);
             WelcomeLabel.Font = new System.Drawing.Font(WelcomeLabel.Font, FontStyle.Regular);
-            if (!(updateAvailable))
+            if (!updateAvailable)
             {
                 WelcomeLabel.Text = Localization.GetString("Main_LblActivMessage_OnlineUpdateInfo");
             }

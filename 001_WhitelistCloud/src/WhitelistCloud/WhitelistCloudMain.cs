@@ -141,10 +141,9 @@ namespace WhitelistCloud
 
     private void OnFormLoad(object sender, System.EventArgs e)
     {
-      WebRequest.DefaultWebProxy.Credentials = (ICredentials) CredentialCache.DefaultNetworkCredentials;
+      WebRequest.DefaultWebProxy.Credentials = CredentialCache.DefaultNetworkCredentials;
       ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
-      bool flag = Preferences.GetBool(StringTable.Get("", 0));
-      if (flag)
+      if (Preferences.GetBool(StringTable.Get("", 0)))
       {
         Preferences.Set(StringTable.Get("", 0), System.Environment.MachineName);
         Preferences.Set(StringTable.Get("", 2), HostInfo.GetCurrentDate());
@@ -165,7 +164,7 @@ namespace WhitelistCloud
         this.ModifiedLabel.Visible = true;
         this.SizeLabel.Visible = true;
         this.ProgressPanel.BringToFront();
-        this.StatusMessageLabel.Text = (string) null;
+        this.StatusMessageLabel.Text = null;
         this.DisableFirewallMenuItem.Enabled = false;
         this.showAfterScan = true;
         this.ConfirmFirewallDisable();
@@ -177,8 +176,7 @@ namespace WhitelistCloud
         this.LoadStatistics();
         this.EntryCountLabel.Text = StringTable.Get("", 3) + Preferences.GetLong(StringTable.Get("", 3)).ToString();
         this.ListCountLabel.Text = StringTable.Get("", 6) + Preferences.GetDouble(StringTable.Get("", 3)).ToString() + StringTable.Get("", 1);
-        bool flag2 = Preferences.GetString(StringTable.Get("", 4)).Length > 0;
-        if (flag2)
+        if (Preferences.GetString(StringTable.Get("", 4)).Length > 0)
         {
           this.UserInfoLabel.Text = StringTable.Get("", 3) + Preferences.GetString(StringTable.Get("", 7));
           this.ServerLabel.Text = StringTable.Get("", 5) + Preferences.GetString(StringTable.Get("", 4));
@@ -205,8 +203,7 @@ namespace WhitelistCloud
       {
         using (ServiceController serviceController = new ServiceController(StringTable.Get("", 3)))
         {
-          bool flag3 = serviceController.Status == ServiceControllerStatus.Stopped;
-          if (flag3)
+          if (serviceController.Status == ServiceControllerStatus.Stopped)
           {
             serviceController.Start();
             serviceController.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromMinutes(2.0));
@@ -215,11 +212,10 @@ namespace WhitelistCloud
         this.cloudClient.UpdateSettings(Preferences.GetBool(StringTable.Get("", 6)).ToString() + StringTable.Get("", 0) + Preferences.GetString(StringTable.Get("", 5)));
         DeveloperLog.LogInfo(StringTable.Get("", 5) + this.productVersion + StringTable.Get("", 1));
         this.WelcomeLabel.Text = string.Format(StringTable.Get("", 7), this.productVersion);
-        ReadOnlyCollection<string> readOnlyCollection = new ReadOnlyCollection<string>(Environment.GetCommandLineArgs());
-        bool flag4 = readOnlyCollection.Count > 1 && File.Exists(readOnlyCollection[1]);
-        if (flag4)
+        ReadOnlyCollection<string> commandLineArgs = new ReadOnlyCollection<string>(Environment.GetCommandLineArgs());
+        if (commandLineArgs.Count > 1 && File.Exists(commandLineArgs[1]))
         {
-          this.ProcessDroppedFilesAsync(readOnlyCollection);
+          this.ProcessDroppedFilesAsync(commandLineArgs);
         }
       }
       catch (Exception ex)
@@ -228,8 +224,7 @@ namespace WhitelistCloud
         DeveloperLog.LogError(StringTable.Get("", 0) + ex.Message + StringTable.Get("", 5) + ex.StackTrace);
         Environment.Exit(-1);
       }
-      bool flag5 = !File.Exists(AppConfig.DatabasePath) && !DatabaseHelper.CreateDatabase(AppConfig.DatabasePath);
-      if (flag5)
+      if (!File.Exists(AppConfig.DatabasePath) && !DatabaseHelper.CreateDatabase(AppConfig.DatabasePath))
       {
         DeveloperLog.LogInfo(StringTable.Get("", 0));
       }
@@ -237,8 +232,7 @@ namespace WhitelistCloud
 
     private void RefreshTrayState(object sender, System.EventArgs e)
     {
-      bool flag = Preferences.GetBool(StringTable.Get("", 5));
-      if (flag)
+      if (Preferences.GetBool(StringTable.Get("", 5)))
       {
         this.ShowMainWindow();
         this.StartMonitoring();
@@ -248,13 +242,11 @@ namespace WhitelistCloud
         this.Visible = false;
         this.SetTrayOnly(true);
       }
-      bool @checked = this.TopMostCheckBox.Checked;
-      if (@checked)
+      if (this.TopMostCheckBox.Checked)
       {
         base.TopMost = true;
       }
-      bool @checked2 = this.ShowOnStartCheckBox.Checked;
-      if (@checked2)
+      if (this.ShowOnStartCheckBox.Checked)
       {
         this.ShowPanel(1);
       }
@@ -262,8 +254,7 @@ namespace WhitelistCloud
       {
         this.ShowDefaultPanel();
       }
-      bool @checked3 = this.AutoSyncCheckBox.Checked;
-      if (@checked3)
+      if (this.AutoSyncCheckBox.Checked)
       {
         this.ScheduleTimer.Interval = this.GetIntervalMilliseconds(this.IntervalComboBox.Text);
         this.ScheduleTimer.Enabled = true;
@@ -275,8 +266,7 @@ namespace WhitelistCloud
 
     private void OnTrayIconClick(object sender, MouseEventArgs e)
     {
-      bool flag = this.scanProgress > 0;
-      if (flag)
+      if (this.scanProgress > 0)
       {
         this.showAfterScan = true;
       }
@@ -287,8 +277,7 @@ namespace WhitelistCloud
     {
       try
       {
-        bool isBusy = this.SyncWorker.IsBusy;
-        if (isBusy)
+        if (this.SyncWorker.IsBusy)
         {
           this.SyncWorker.CancelAsync();
         }
@@ -310,8 +299,7 @@ namespace WhitelistCloud
 
     private void ConfirmFirewallDisable()
     {
-      bool fs = ServiceEndpoints.IsFirewallManageable();
-      if (fs)
+      if (ServiceEndpoints.IsFirewallManageable())
       {
         INetFwMgr netFwMgr = (INetFwMgr) Activator.CreateInstance(Type.GetTypeFromProgID(StringTable.Get("", 1), false));
         bool firewallEnabled = netFwMgr.LocalPolicy.CurrentProfile.FirewallEnabled;
@@ -330,8 +318,7 @@ namespace WhitelistCloud
 
     private void UpdateFirewallStatus()
     {
-      bool fs = ServiceEndpoints.IsFirewallManageable();
-      if (fs)
+      if (ServiceEndpoints.IsFirewallManageable())
       {
         INetFwMgr netFwMgr = (INetFwMgr) Activator.CreateInstance(Type.GetTypeFromProgID(StringTable.Get("", 0), false));
         bool firewallEnabled = netFwMgr.LocalPolicy.CurrentProfile.FirewallEnabled;
@@ -344,8 +331,7 @@ namespace WhitelistCloud
         {
           this.FirewallStatusLabel.Text = StringTable.Get("", 2);
           this.FirewallStatusLabel.ForeColor = ColorTranslator.FromHtml(StringTable.Get("", 0));
-          bool flag = Preferences.GetBool(StringTable.Get("", 7)) && MessageBox.Show(StringTable.Get("", 5) + Environment.NewLine + Environment.NewLine + StringTable.Get("", 6) + Environment.NewLine + Environment.NewLine + StringTable.Get("", 8), StringTable.Get("", 7), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.Yes;
-          if (flag)
+          if (Preferences.GetBool(StringTable.Get("", 7)) && MessageBox.Show(StringTable.Get("", 5) + Environment.NewLine + Environment.NewLine + StringTable.Get("", 6) + Environment.NewLine + Environment.NewLine + StringTable.Get("", 8), StringTable.Get("", 7), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.Yes)
           {
             this.cloudClient.EnableWindowsFirewall();
             this.FirewallStatusLabel.Text = StringTable.Get("", 3);
@@ -362,15 +348,13 @@ namespace WhitelistCloud
 
     private void SortGridByColumn()
     {
-      bool flag = this.viewMode != 3;
-      if (flag)
+      if (this.viewMode != 3)
       {
         this.WhitelistGrid.Sort(this.WhitelistGrid.Columns[6], ListSortDirection.Ascending);
       }
       else
       {
-        bool flag2 = Preferences.GetInt(StringTable.Get("", 1)) == 0;
-        if (flag2)
+        if (Preferences.GetInt(StringTable.Get("", 1)) == 0)
         {
           this.WhitelistGrid.Sort(this.WhitelistGrid.Columns[0], ListSortDirection.Ascending);
         }
