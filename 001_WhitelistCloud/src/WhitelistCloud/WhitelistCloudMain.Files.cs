@@ -38,13 +38,13 @@ namespace WhitelistCloud
                 {
                     #region
 
-                    var lastScNnFolder = Preferences.GetString(Registrys.HKCULMDCentralRegKey + "\\" + b64.Decode64(Values.K8UMaintain3));
+                    var lastFolder = Preferences.GetString(Registrys.HKCULMDCentralRegKey + "\\" + b64.Decode64(Values.K8UMaintain3));
 
-                    if (string.IsNullOrEmpty(lastScNnFolder) | !Directory.Exists(lastScNnFolder))
-                        lastScNnFolder = AppConfig.DefaultFolder;
+                    if (string.IsNullOrEmpty(lastFolder) | !Directory.Exists(lastFolder))
+                        lastFolder = AppConfig.DefaultFolder;
 
                     OpenFileDialog1.Title = Locs.Instance.Locs.Restoration1;
-                    OpenFileDialog1.InitialDirectory = lastScNnFolder;
+                    OpenFileDialog1.InitialDirectory = lastFolder;
                     OpenFileDialog1.Filter = Config.OpenFilesMaskU.GwSubstring(0, 0) + Config.OpenFilesMaskU.GwSubstring(2, 0);
                     OpenFileDialog1.FilterIndex = 2;
                     OpenFileDialog1.RestoreDirectory = true;
@@ -125,12 +125,12 @@ namespace WhitelistCloud
                 return;
             }
 
-            string np = string.Empty;
+            string argument = string.Empty;
 
             if (args.Count > 1)
-                np = args[1];
+                argument = args[1];
 
-            if (np.Equals(StringTable.Get("", 7)))
+            if (argument.Equals(StringTable.Get("", 7)))
             {
                 MessageBox.Show(StringTable.Get("", 6) + Environment.NewLine + Environment.NewLine + StringTable.Get("", 6), StringTable.Get("", 8), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
@@ -156,13 +156,13 @@ namespace WhitelistCloud
 
             StartLoading();
 
-            bool h = false;
+            bool success = false;
 
             try
             {
-                if (File.Exists(np) && AppConfig.IsSupportedExtension(Path.GetExtension(np).ToLower()))
+                if (File.Exists(argument) && AppConfig.IsSupportedExtension(Path.GetExtension(argument).ToLower()))
                 {
-                    h = await VerifyFileAsync(np, 1);
+                    success = await VerifyFileAsync(argument, 1);
 
                     if (!Visible)
                     {
@@ -175,7 +175,7 @@ namespace WhitelistCloud
             catch (Exception) { }
 
             SettingsPanel.SendToBack();
-            FinishLoading(h, true);
+            FinishLoading(success, true);
         }
 
         private async Task<bool> VerifyFileAsync(string fileName, int fileCount)
