@@ -29,37 +29,37 @@ internal class ImageResources
         ImageResources.resourceCulture = value;
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey0()
+    internal static global::System.Drawing.Bitmap GetPanelBackground1()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 0), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey8()
+    internal static global::System.Drawing.Bitmap GetPanelBackground2()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 8), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey4()
+    internal static global::System.Drawing.Bitmap GetPanelBackground3()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 4), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey2()
+    internal static global::System.Drawing.Bitmap GetPanelBackground4()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 2), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey6()
+    internal static global::System.Drawing.Bitmap GetSmallButton()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 6), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey2B()
+    internal static global::System.Drawing.Bitmap GetUpdateStatus()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 2), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
@@ -77,13 +77,13 @@ internal class ImageResources
         return ((global::System.Drawing.Icon)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey4B()
+    internal static global::System.Drawing.Bitmap GetLogo()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 4), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));
     }
 
-    internal static global::System.Drawing.Bitmap GetBitmapKey8B()
+    internal static global::System.Drawing.Bitmap GetSearching()
     {
         object obj = ImageResources.GetResourceManager().GetObject(StringTable.GetString("", 8), ImageResources.resourceCulture);
         return ((global::System.Drawing.Bitmap)(obj));

@@ -122,7 +122,7 @@ namespace WhitelistCloud
 			this.IntervalPanel.SuspendLayout();
 			this.LoginPanel.SuspendLayout();
 			base.SuspendLayout();
-			this.LogoPictureBox.BackgroundImage = ImageResources.GetBitmapKey4B();
+			this.LogoPictureBox.BackgroundImage = ImageResources.GetLogo();
 			this.LogoPictureBox.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None;
 			this.LogoPictureBox.Location = new System.Drawing.Point(10, 10);
 			this.LogoPictureBox.Name = WhitelistCloud.StringTable.GetString("", 1);
@@ -134,7 +134,7 @@ namespace WhitelistCloud
 			this.LogoPictureBox.MouseMove += new System.Windows.Forms.MouseEventHandler(OnLogoMouseMove);
 			this.LogoPictureBox.MouseUp += new System.Windows.Forms.MouseEventHandler(OnLogoMouseUp);
 			this.ToggleButton.BackColor = System.Drawing.Color.Transparent;
-			this.ToggleButton.BackgroundImage = ImageResources.GetBitmapKey8B();
+			this.ToggleButton.BackgroundImage = ImageResources.GetSearching();
 			this.ToggleButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.ToggleButton.FlatAppearance.BorderSize = 0;
 			this.ToggleButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
@@ -148,7 +148,7 @@ namespace WhitelistCloud
 			this.ToggleButton.Visible = false;
 			this.ToggleButton.MouseDown += new System.Windows.Forms.MouseEventHandler(OnTrayMenuClick);
 			this.ExitButton.BackColor = System.Drawing.Color.Transparent;
-			this.ExitButton.BackgroundImage = ImageResources.GetBitmapKey6();
+			this.ExitButton.BackgroundImage = ImageResources.GetSmallButton();
 			this.ExitButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.ExitButton.FlatAppearance.BorderSize = 0;
 			this.ExitButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
@@ -171,7 +171,7 @@ namespace WhitelistCloud
 			this.HeaderPanel.DragEnter += new System.Windows.Forms.DragEventHandler(OnHeaderPanelDragEnter);
 			this.HeaderPanel.MouseDown += new System.Windows.Forms.MouseEventHandler(OnHeaderPanelMouseDown);
 			this.AddButton.BackColor = System.Drawing.Color.Transparent;
-			this.AddButton.BackgroundImage = ImageResources.GetBitmapKey6();
+			this.AddButton.BackgroundImage = ImageResources.GetSmallButton();
 			this.AddButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.AddButton.FlatAppearance.BorderSize = 0;
 			this.AddButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
@@ -347,7 +347,7 @@ namespace WhitelistCloud
 			this.RetryTimer.Interval = 5;
 			this.RetryTimer.Tick += new System.EventHandler(OnRetryTimerTick);
 			this.DetailsPanel.BackColor = System.Drawing.Color.White;
-			this.DetailsPanel.BackgroundImage = ImageResources.GetBitmapKey0();
+			this.DetailsPanel.BackgroundImage = ImageResources.GetPanelBackground1();
 			this.DetailsPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch;
 			this.DetailsPanel.Controls.Add(this.ManageButton);
 			this.DetailsPanel.Controls.Add(this.SourceLabel);
@@ -419,7 +419,7 @@ namespace WhitelistCloud
 			this.TargetLabel.MouseEnter += new System.EventHandler(OnTargetLabelMouseEnter);
 			this.TargetLabel.MouseLeave += new System.EventHandler(OnTargetLabelMouseLeave);
 			this.RefreshButton.BackColor = System.Drawing.Color.Transparent;
-			this.RefreshButton.BackgroundImage = ImageResources.GetBitmapKey6();
+			this.RefreshButton.BackgroundImage = ImageResources.GetSmallButton();
 			this.RefreshButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.RefreshButton.FlatAppearance.BorderSize = 0;
 			this.RefreshButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
@@ -561,7 +561,7 @@ namespace WhitelistCloud
 			this.SpeedLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 			this.SpeedLabel.MouseDown += new System.Windows.Forms.MouseEventHandler(OnSpeedLabelMouseDown);
 			this.OverviewPanel.BackColor = System.Drawing.Color.White;
-			this.OverviewPanel.BackgroundImage = ImageResources.GetBitmapKey2();
+			this.OverviewPanel.BackgroundImage = ImageResources.GetPanelBackground4();
 			this.OverviewPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch;
 			this.OverviewPanel.Controls.Add(this.AboutLabel);
 			this.OverviewPanel.Controls.Add(this.ServerLabel);
@@ -647,7 +647,7 @@ namespace WhitelistCloud
 			this.FirewallStatusLabel.MouseEnter += new System.EventHandler(OnFirewallStatusLabelMouseEnter);
 			this.FirewallStatusLabel.MouseLeave += new System.EventHandler(OnFirewallStatusLabelMouseLeave);
 			this.AvatarPictureBox.BackColor = System.Drawing.Color.Transparent;
-			this.AvatarPictureBox.BackgroundImage = ImageResources.GetBitmapKey2B();
+			this.AvatarPictureBox.BackgroundImage = ImageResources.GetUpdateStatus();
 			this.AvatarPictureBox.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.AvatarPictureBox.Location = new System.Drawing.Point(16, 94);
 			this.AvatarPictureBox.Name = WhitelistCloud.StringTable.GetString("", 0);
@@ -779,7 +779,7 @@ namespace WhitelistCloud
 			this.ConnectionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 			this.ConnectionLabel.Click += new System.EventHandler(OnConnectionLabelClick);
 			this.FooterPanel.BackColor = System.Drawing.Color.White;
-			this.FooterPanel.BackgroundImage = ImageResources.GetBitmapKey8();
+			this.FooterPanel.BackgroundImage = ImageResources.GetPanelBackground2();
 			this.FooterPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch;
 			this.FooterPanel.Controls.Add(this.ErrorLabel);
 			this.FooterPanel.Controls.Add(this.HintLabel);
@@ -927,7 +927,7 @@ namespace WhitelistCloud
 			this.ProgressPanel.Size = new System.Drawing.Size(530, 290);
 			this.ProgressPanel.TabIndex = 149;
 			this.DetailsButton.BackColor = System.Drawing.Color.Transparent;
-			this.DetailsButton.BackgroundImage = ImageResources.GetBitmapKey6();
+			this.DetailsButton.BackgroundImage = ImageResources.GetSmallButton();
 			this.DetailsButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center;
 			this.DetailsButton.FlatAppearance.BorderSize = 0;
 			this.DetailsButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
@@ -1045,7 +1045,7 @@ namespace WhitelistCloud
 			this.LogCheckBox.UseVisualStyleBackColor = true;
 			this.LogCheckBox.CheckedChanged += new System.EventHandler(OnLogCheckedChanged);
 			this.IntervalPanel.BackColor = System.Drawing.Color.White;
-			this.IntervalPanel.BackgroundImage = ImageResources.GetBitmapKey4();
+			this.IntervalPanel.BackgroundImage = ImageResources.GetPanelBackground3();
 			this.IntervalPanel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch;
 			this.IntervalPanel.Controls.Add(this.RegisterLabel);
 			this.IntervalPanel.Controls.Add(this.ServerComboBox);
