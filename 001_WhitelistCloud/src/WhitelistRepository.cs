@@ -13,18 +13,18 @@ class WhitelistRepository
         this.databasePath = databasePath;
     }
 
-    internal bool Exists(string fileName, long fileSize)
+    internal bool Exists(string fileHash, long fileSize)
     {
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 8), StringTable.uk("", 2), StringTable.uk("", 3), StringTable.uk("", 8));
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), fileName);
-                    DatabaseHelper.dg(command, StringTable.uk("", 1), fileSize);
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), fileHash);
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 1), fileSize);
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
                         result = reader.Read();
@@ -45,7 +45,7 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
@@ -74,27 +74,27 @@ class WhitelistRepository
                         StringTable.uk("", 0),
                         StringTable.uk("", 1)
                     });
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), DateTime.Now);
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ei());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ej());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.ek());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.el());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), record.em());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), record.eo());
-                    DatabaseHelper.dg(command, StringTable.uk("", 0), (long)record.ep());
-                    DatabaseHelper.dg(command, StringTable.uk("", 2), record.eq());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.er());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.es());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.et());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.eu());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.ev());
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.ew());
-                    DatabaseHelper.dg(command, StringTable.uk("", 5), record.ex());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.ey());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.ez());
-                    DatabaseHelper.dg(command, StringTable.uk("", 4), record.fa());
-                    DatabaseHelper.dg(command, StringTable.uk("", 8), record.fb());
+                    DatabaseHelper.SetDateTimeTypeCommandParameters(command, StringTable.uk("", 2), DateTime.Now);
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.ValidFile());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.TrustedFile());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SafeFile());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 2), record.FileName());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 0), record.FilePath());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.FileHash());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 6), record.FilePublisher());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 0), (long)record.FileSize());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SmartScreenResult());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.Algorithm1Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.Algorithm2Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 4), record.Algorithm3Probability());
+                    DatabaseHelper.SetDoubleTypeCommandParameters(command, StringTable.uk("", 5), record.VoodooAiComposite());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.User());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 3), record.UserManuallyAllowed());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 5), record.UserFalsePositive());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 8), record.MachineID());
+                    DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.ManualVerdict());
+                    DatabaseHelper.SetDateTimeTypeCommandParameters(command, StringTable.uk("", 4), record.ManualVerdictDate());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.MalwareAnalyst());
                     result = (command.ExecuteNonQuery() == 1);
                 }
             }
@@ -112,7 +112,7 @@ class WhitelistRepository
         int result = 0;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
@@ -148,13 +148,13 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 2), StringTable.uk("", 0), StringTable.uk("", 7), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 7), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 6), (long)record.ep());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 7), record.FileHash());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 6), (long)record.FileSize());
                     using (SQLiteDataReader reader = command.ExecuteReader())
                     {
                         while (reader.Read())
@@ -185,9 +185,9 @@ class WhitelistRepository
         bool result = false;
         try
         {
-            if (Exists(record.en(), (long)record.ep()))
+            if (Exists(record.FileHash(), (long)record.FileSize()))
             {
-                using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+                using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
                 {
                     using (SQLiteCommand command = new SQLiteCommand(connection))
                     {
@@ -201,12 +201,12 @@ class WhitelistRepository
                             StringTable.uk("", 0),
                             StringTable.uk("", 3)
                         });
-                        DatabaseHelper.dg(command, StringTable.uk("", 2), record.ek());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), record.en());
-                        DatabaseHelper.dg(command, StringTable.uk("", 8), (long)record.ep());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.ev());
-                        DatabaseHelper.dg(command, StringTable.uk("", 1), record.ew());
-                        DatabaseHelper.dg(command, StringTable.uk("", 4), record.ex());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 2), record.SafeFile());
+                        DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 8), record.FileHash());
+                        DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 8), (long)record.FileSize());
+                        DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 4), record.User());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 1), record.UserManuallyAllowed());
+                        DatabaseHelper.SetIntTypeCommandParameters(command, StringTable.uk("", 4), record.UserFalsePositive());
                         result = (command.ExecuteNonQuery() == 1);
                     }
                 }
@@ -226,30 +226,30 @@ class WhitelistRepository
 
     internal IList<FileRecord> LoadAll()
     {
-        int int1 = 0;
-        int int2 = 0;
-        int int3 = 0;
-        string string1 = string.Empty;
-        string string2 = string.Empty;
-        string string3 = string.Empty;
-        string string4 = string.Empty;
-        long size = 0L;
-        int int4 = 0;
-        double double1 = 0.0;
-        double double2 = 0.0;
-        double double3 = 0.0;
-        double double4 = 0.0;
-        string string5 = string.Empty;
-        int int5 = 0;
-        int int6 = 0;
-        int int7 = 0;
-        int int8 = 0;
-        DateTime dateTime = default(DateTime);
+        int validFile = 0;
+        int trustedFile = 0;
+        int safeFile = 0;
+        string fileName = string.Empty;
+        string filePath = string.Empty;
+        string fileHash = string.Empty;
+        string filePublisher = string.Empty;
+        long fileSize = 0L;
+        int smartScreenResult = 0;
+        double algorithm1Probability = 0.0;
+        double algorithm2Probability = 0.0;
+        double algorithm3Probability = 0.0;
+        double voodooAiComposite = 0.0;
+        string user = string.Empty;
+        int userManuallyAllowed = 0;
+        int userFalsePositive = 0;
+        int machineId = 0;
+        int manualVerdict = 0;
+        DateTime manualVerdictDate = default(DateTime);
         IList<FileRecord> result;
         try
         {
             IList<FileRecord> list = new List<FileRecord>();
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand sqlComm = new SQLiteCommand(connection))
                 {
@@ -258,111 +258,111 @@ class WhitelistRepository
                     {
                         while (sqlReader.Read())
                         {
-                            DateTime dateTime2 = DateTime.Now;
+                            DateTime timeStamp = DateTime.Now;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                dateTime2 = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 0))), CultureInfo.InvariantCulture.DateTimeFormat);
+                                timeStamp = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 0))), CultureInfo.InvariantCulture.DateTimeFormat);
                             }
-                            int1 = 0;
+                            validFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 4))))
                             {
-                                int1 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
+                                validFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
                             }
-                            int2 = 0;
+                            trustedFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 1))))
                             {
-                                int2 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
+                                trustedFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 6)));
                             }
-                            int3 = 0;
+                            safeFile = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
-                                int3 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
+                                safeFile = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
                             }
-                            string1 = string.Empty;
+                            fileName = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                string1 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                fileName = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            string2 = string.Empty;
+                            filePath = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 5))))
                             {
-                                string2 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 7)));
+                                filePath = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 7)));
                             }
-                            string3 = string.Empty;
+                            fileHash = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 1))))
                             {
-                                string3 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                fileHash = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            string4 = string.Empty;
+                            filePublisher = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 2))))
                             {
-                                string4 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 8)));
+                                filePublisher = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 8)));
                             }
-                            size = 0L;
+                            fileSize = 0L;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 5))))
                             {
-                                size = sqlReader.GetInt64(sqlReader.GetOrdinal(StringTable.uk("", 8)));
+                                fileSize = sqlReader.GetInt64(sqlReader.GetOrdinal(StringTable.uk("", 8)));
                             }
-                            int4 = 0;
+                            smartScreenResult = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 0))))
                             {
-                                int4 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 7)));
+                                smartScreenResult = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 7)));
                             }
-                            double1 = 0.0;
+                            algorithm1Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                double1 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 8))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm1Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 8))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double2 = 0.0;
+                            algorithm2Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                double2 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm2Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double3 = 0.0;
+                            algorithm3Probability = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 8))))
                             {
-                                double3 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 1))), CultureInfo.InvariantCulture.NumberFormat);
+                                algorithm3Probability = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 1))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            double4 = 0.0;
+                            voodooAiComposite = 0.0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 8))))
                             {
-                                double4 = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
+                                voodooAiComposite = Convert.ToDouble(sqlReader.GetDouble(sqlReader.GetOrdinal(StringTable.uk("", 6))), CultureInfo.InvariantCulture.NumberFormat);
                             }
-                            string5 = string.Empty;
+                            user = string.Empty;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 7))))
                             {
-                                string5 = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                user = sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            int5 = 0;
+                            userManuallyAllowed = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 6))))
                             {
-                                int5 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
+                                userManuallyAllowed = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 4)));
                             }
-                            int6 = 0;
+                            userFalsePositive = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 0))))
                             {
-                                int6 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                userFalsePositive = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            int7 = 0;
+                            machineId = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 4))))
                             {
-                                int7 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 1)));
+                                machineId = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 1)));
                             }
-                            int8 = 0;
+                            manualVerdict = 0;
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
-                                int8 = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
+                                manualVerdict = sqlReader.GetInt32(sqlReader.GetOrdinal(StringTable.uk("", 2)));
                             }
-                            dateTime = default(DateTime);
+                            manualVerdictDate = default(DateTime);
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 2))))
                             {
-                                dateTime = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 3))), CultureInfo.InvariantCulture.DateTimeFormat);
+                                manualVerdictDate = Convert.ToDateTime(sqlReader.GetDateTime(sqlReader.GetOrdinal(StringTable.uk("", 3))), CultureInfo.InvariantCulture.DateTimeFormat);
                             }
                             if (!sqlReader.IsDBNull(sqlReader.GetOrdinal(StringTable.uk("", 3))))
                             {
                                 sqlReader.GetString(sqlReader.GetOrdinal(StringTable.uk("", 5)));
                             }
-                            FileRecord item = new FileRecord(dateTime2, int1, int2, int3, string1, string2, string3, string4, (ulong)size, int4, double1, double2, double3, double4, string5, int5, int6, int7, int8, dateTime, StringTable.uk("", 5));
+                            FileRecord item = new FileRecord(timeStamp, validFile, trustedFile, safeFile, fileName, filePath, fileHash, filePublisher, (ulong)fileSize, smartScreenResult, algorithm1Probability, algorithm2Probability, algorithm3Probability, voodooAiComposite, user, userManuallyAllowed, userFalsePositive, machineId, manualVerdict, manualVerdictDate, StringTable.uk("", 5));
                             list.Add(item);
                         }
                     }
@@ -407,7 +407,7 @@ class WhitelistRepository
                 dataTable.Columns.Add(StringTable.uk("", 4));
                 dataTable.Columns.Add(StringTable.uk("", 5));
                 dataTable.Columns.Add(StringTable.uk("", 0));
-                using (SQLiteConnection sqlConn = DatabaseHelper.dj(this.databasePath))
+                using (SQLiteConnection sqlConn = DatabaseHelper.GetConnection(this.databasePath))
                 {
                     using (SQLiteCommand sqlComm = new SQLiteCommand(sqlConn))
                     {
@@ -433,13 +433,13 @@ class WhitelistRepository
     {
         try
         {
-            using (SQLiteConnection connection = DatabaseHelper.dj(this.databasePath))
+            using (SQLiteConnection connection = DatabaseHelper.GetConnection(this.databasePath))
             {
                 using (SQLiteCommand command = new SQLiteCommand(connection))
                 {
                     command.CommandText = string.Format(CultureInfo.InvariantCulture, StringTable.uk("", 5), StringTable.uk("", 2), StringTable.uk("", 5), StringTable.uk("", 6));
-                    DatabaseHelper.dg(command, StringTable.uk("", 3), record.en());
-                    DatabaseHelper.dg(command, StringTable.uk("", 1), (long)record.ep());
+                    DatabaseHelper.SetStringTypeCommandParameters(command, StringTable.uk("", 3), record.FileHash());
+                    DatabaseHelper.SetInt64TypeCommandParameters(command, StringTable.uk("", 1), (long)record.FileSize());
                     command.ExecuteNonQuery();
                 }
             }
