@@ -17,11 +17,11 @@ internal static class WhitelistPolicy
   internal static string StoragePath = AppPaths.GetStatusDirectory();
   internal static WhitelistStorage Storage = new WhitelistStorage(WhitelistPolicy.StoragePath);
   internal static long MaxFileSizeBytes = 524288000;
-  internal static string DefaultLabel = StringLookup.ln("", 4);
+  internal static string CloudUrl = StringLookup.ln("", 4);
   internal static string FallbackLabel = StringLookup.ln("", 7);
-  internal static string ProbeText = StringLookup.ln("", 1);
-  internal static string ConfigLabel = StringLookup.ln("", 5);
-  internal static string EnvironmentKey = StringLookup.ln("", 3);
+  internal static string DatabaseConnectionString = StringLookup.ln("", 1);
+  internal static string WhitelistTableName = StringLookup.ln("", 5);
+  internal static string SmartScreenTableName = StringLookup.ln("", 3);
   internal static string TempPath = Environment.GetEnvironmentVariable(StringLookup.ln("", 3));
   internal static string UserProfilePath = Environment.GetEnvironmentVariable(StringLookup.ln("", 0));
   internal static string LocalAppDataPath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);

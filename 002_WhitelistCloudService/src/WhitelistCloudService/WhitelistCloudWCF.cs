@@ -438,9 +438,9 @@ namespace WhitelistCloudService
 
             try
             {
-                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.ProbeText))
+                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.DatabaseConnectionString))
                 {
-                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.ConfigLabel + " WHERE FileHash = @FileHash AND FileSize = @FileSize", conn))
+                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.WhitelistTableName + " WHERE FileHash = @FileHash AND FileSize = @FileSize", conn))
                     {
                         sqlCmd.Connection = conn;
 
@@ -749,9 +749,9 @@ namespace WhitelistCloudService
             {
                 int smartScreenBehavior = 0;
 
-                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.ProbeText))
+                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.DatabaseConnectionString))
                 {
-                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.EnvironmentKey + " WHERE Name = @Name AND Mode = @Mode", conn))
+                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.SmartScreenTableName + " WHERE Name = @Name AND Mode = @Mode", conn))
                     {
                         sqlCmd.Connection = conn;
 
@@ -884,7 +884,7 @@ namespace WhitelistCloudService
                     {
                         using (MyWebClient client = new MyWebClient(timeout))
                         {
-                            using (client.OpenRead(WhitelistPolicy.DefaultLabel))
+                            using (client.OpenRead(WhitelistPolicy.CloudUrl))
                             {
                                 serverExists = true;
                             }
