@@ -131,33 +131,33 @@ internal static class WhitelistPolicy
     };
   }
 
-  internal static bool StartsWithSystemPrefix(string ext)
+  internal static bool StartsWithSystemPrefix(string path)
   {
     foreach (string programFilesDir in WhitelistPolicy.ProgramFiles)
     {
-      if (ext.ToLower().StartsWith(programFilesDir))
+      if (path.ToLower().StartsWith(programFilesDir))
         return true;
     }
     return false;
   }
 
-  internal static bool StartsWithBlockedPrefix(string ext)
+  internal static bool StartsWithBlockedPrefix(string processName)
   {
     foreach (string commonProcess in WhitelistPolicy.CommonProcesses)
     {
-      if (ext.ToLower().StartsWith(commonProcess))
+      if (processName.ToLower().StartsWith(commonProcess))
         return true;
     }
     return false;
   }
 
-  internal static void RegisterWhitelistItem(WhitelistItem processPath)
+  internal static void RegisterWhitelistItem(WhitelistItem item)
   {
     try
     {
-      if (WhitelistPolicy.Storage.DoesWhitelistItemExist(processPath))
+      if (WhitelistPolicy.Storage.DoesWhitelistItemExist(item))
         return;
-      WhitelistPolicy.Storage.AddWhitelistItem(processPath);
+      WhitelistPolicy.Storage.AddWhitelistItem(item);
     }
     catch (Exception ex)
     {
@@ -167,15 +167,15 @@ internal static class WhitelistPolicy
 
   private static string GetOSVersion()
   {
-    string str1 = Registry.GetValue(StringLookup.ln("", 5), StringLookup.ln("", 1), (object) "").ToString();
-    string str2 = StringLookup.ln("", 4);
-    if (str1.Contains(StringLookup.ln("", 4)) || str1.Contains(StringLookup.ln("", 2)) || str1.Contains(StringLookup.ln("", 7)))
-      str2 = StringLookup.ln("", 5);
-    else if (str1.Contains(StringLookup.ln("", 2)) || str1.Contains(StringLookup.ln("", 0)))
-      str2 = StringLookup.ln("", 1);
-    else if (str1.Contains(StringLookup.ln("", 6)) || str1.Contains(StringLookup.ln("", 8)))
-      str2 = StringLookup.ln("", 8);
-    return str2;
+    string registryValue = Registry.GetValue(StringLookup.ln("", 5), StringLookup.ln("", 1), "").ToString();
+    string osVersion = StringLookup.ln("", 4);
+    if (registryValue.Contains(StringLookup.ln("", 4)) || registryValue.Contains(StringLookup.ln("", 2)) || registryValue.Contains(StringLookup.ln("", 7)))
+      osVersion = StringLookup.ln("", 5);
+    else if (registryValue.Contains(StringLookup.ln("", 2)) || registryValue.Contains(StringLookup.ln("", 0)))
+      osVersion = StringLookup.ln("", 1);
+    else if (registryValue.Contains(StringLookup.ln("", 6)) || registryValue.Contains(StringLookup.ln("", 8)))
+      osVersion = StringLookup.ln("", 8);
+    return osVersion;
   }
 
   internal static string GetInformationalVersion()
