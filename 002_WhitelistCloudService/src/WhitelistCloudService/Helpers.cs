@@ -81,7 +81,7 @@ class FirewallRules
 				}
 			}
 
-			if (direction == 1 || direction == 3)
+			if (direction == AgentSettings.FirewallModeInbound || direction == AgentSettings.FirewallModeBoth)
 			{
 				NetFwTypeLib.INetFwRule hanInboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
 
@@ -97,7 +97,7 @@ class FirewallRules
 				pol.Rules.Add(hanInboundRule);
 			}
 
-			if (direction == 2 || direction == 3)
+			if (direction == AgentSettings.FirewallModeOutbound || direction == AgentSettings.FirewallModeBoth)
 			{
 				NetFwTypeLib.INetFwRule hanOutboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
 

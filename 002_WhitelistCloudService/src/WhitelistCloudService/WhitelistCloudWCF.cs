@@ -97,7 +97,7 @@ namespace WhitelistCloudService
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
         bool IWhitelistCloud.CheckAddFirewallRule(string processPath)
         {
-            return FirewallRules.AddFirewallRule(processPath, 2);
+            return FirewallRules.AddFirewallRule(processPath, AgentSettings.FirewallModeOutbound);
             
         }
 
@@ -250,7 +250,7 @@ namespace WhitelistCloudService
                         {
                             bool safeFile = ValidateWhitelistItem(item);
                             if (WhitelistPolicy.IsEnabled && safeFile == false)
-                                FirewallRules.AddFirewallRule(item.FilePath, 2);
+                                FirewallRules.AddFirewallRule(item.FilePath, AgentSettings.FirewallModeOutbound);
                         }
                     }
                     finally
@@ -301,7 +301,7 @@ namespace WhitelistCloudService
                                             DeveloperLog.LogInfo(file + " was cloud checked with result: " + safeFile.ToString());
 
                                             if (WhitelistPolicy.IsEnabled && safeFile == false)
-                                                FirewallRules.AddFirewallRule(item.FilePath, 2);
+                                                FirewallRules.AddFirewallRule(item.FilePath, AgentSettings.FirewallModeOutbound);
                                         }
                                     }
                                     finally
@@ -820,7 +820,7 @@ namespace WhitelistCloudService
 
         private bool IsValidWindowsSystemFile(string filePath)
         {
-            int _value;
+            ProcessHelper.Native.VerifyResult verifyResult;
             bool returnValue;
 
             try
@@ -830,9 +830,9 @@ namespace WhitelistCloudService
                     HasReadPermissionOnFile(filePath) &&                         //check for NTFS ACL to read the file
                     filePath.ToLower().StartsWith(WhitelistPolicy.SystemDriveRoot))  //check to see if windows folder is part of filepath
                 {
-                    _value = (int)ProcessHelper.Native.Cryptography.VerifyFile(filePath);   // Verify the file - if invalid proceed to return default value
+                    verifyResult = ProcessHelper.Native.Cryptography.VerifyFile(filePath);   // Verify the file - if invalid proceed to return default value
                     
-                    if (_value == 2 || _value == 6)
+                    if (verifyResult == ProcessHelper.Native.VerifyResult.Trusted || verifyResult == ProcessHelper.Native.VerifyResult.SecuritySettings)
                     {
                         returnValue = true;
                     }
