@@ -45,7 +45,7 @@ class FirewallRules
 		NetFwTypeLib.INetFwPolicy2 pol;
 		string ruleName;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -60,7 +60,7 @@ class FirewallRules
 
 			ruleName = StringLookup.ln("", 5) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -70,7 +70,7 @@ class FirewallRules
 					if (!string.IsNullOrEmpty(rule.ApplicationName) &&
 							string.Compare(applicationPath, rule.ApplicationName, StringComparison.InvariantCultureIgnoreCase) == 0 &&
 							rule.Profiles == (int)firewallProfiles &&
-							rule.Protocol == (int)dnsmatchProtocol)
+							rule.Protocol == (int)protocolType)
 					{
 						return true;
 					}
@@ -83,34 +83,34 @@ class FirewallRules
 
 			if (direction == AgentSettings.FirewallModeInbound || direction == AgentSettings.FirewallModeBoth)
 			{
-				NetFwTypeLib.INetFwRule hanInboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
+				NetFwTypeLib.INetFwRule inboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
 
-				hanInboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN;
-				hanInboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
-				hanInboundRule.Name = ruleName;
-				hanInboundRule.ApplicationName = applicationPath;
-				hanInboundRule.Profiles = (int)firewallProfiles;
-				hanInboundRule.Protocol = (int)dnsmatchProtocol;
-				hanInboundRule.Enabled = true;
-				hanInboundRule.InterfaceTypes = StringLookup.ln("", 2);
+				inboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN;
+				inboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
+				inboundRule.Name = ruleName;
+				inboundRule.ApplicationName = applicationPath;
+				inboundRule.Profiles = (int)firewallProfiles;
+				inboundRule.Protocol = (int)protocolType;
+				inboundRule.Enabled = true;
+				inboundRule.InterfaceTypes = StringLookup.ln("", 2);
 
-				pol.Rules.Add(hanInboundRule);
+				pol.Rules.Add(inboundRule);
 			}
 
 			if (direction == AgentSettings.FirewallModeOutbound || direction == AgentSettings.FirewallModeBoth)
 			{
-				NetFwTypeLib.INetFwRule hanOutboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
+				NetFwTypeLib.INetFwRule outboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
 
-				hanOutboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT;
-				hanOutboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
-				hanOutboundRule.Name = ruleName;
-				hanOutboundRule.ApplicationName = applicationPath;
-				hanOutboundRule.Profiles = (int)firewallProfiles;
-				hanOutboundRule.Protocol = (int)dnsmatchProtocol;
-				hanOutboundRule.Enabled = true;
-				hanOutboundRule.InterfaceTypes = StringLookup.ln("", 1);
+				outboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT;
+				outboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
+				outboundRule.Name = ruleName;
+				outboundRule.ApplicationName = applicationPath;
+				outboundRule.Profiles = (int)firewallProfiles;
+				outboundRule.Protocol = (int)protocolType;
+				outboundRule.Enabled = true;
+				outboundRule.InterfaceTypes = StringLookup.ln("", 1);
 
-				pol.Rules.Add(hanOutboundRule);
+				pol.Rules.Add(outboundRule);
 			}
 
 			return true;
@@ -128,7 +128,7 @@ class FirewallRules
 		string ruleName;
 		bool result;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -136,7 +136,7 @@ class FirewallRules
 
 			ruleName = StringLookup.ln("", 4) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -146,7 +146,7 @@ class FirewallRules
 					if (!string.IsNullOrEmpty(rule.ApplicationName) &&
 							string.Compare(applicationPath, rule.ApplicationName, StringComparison.InvariantCultureIgnoreCase) == 0 &&
 							rule.Profiles == (int)firewallProfiles &&
-							rule.Protocol == (int)dnsmatchProtocol)
+							rule.Protocol == (int)protocolType)
 					{
 						pol.Rules.Remove(ruleName);
 					}
@@ -170,7 +170,7 @@ class FirewallRules
 	{
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 		bool result;
 
 		try
@@ -179,7 +179,7 @@ class FirewallRules
 
 			prefixToMatch = StringLookup.ln("", 8);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
 			{
@@ -187,7 +187,7 @@ class FirewallRules
 				{
 					if (rule.Name.ToLower().StartsWith(prefixToMatch.ToLower()) &&
 						rule.Profiles == (int)firewallProfiles &&
-						rule.Protocol == (int)dnsmatchProtocol &&
+						rule.Protocol == (int)protocolType &&
 						!File.Exists(rule.Name.Replace(prefixToMatch, null)))
 					{
 						pol.Rules.Remove(rule.Name);
@@ -211,7 +211,7 @@ class FirewallRules
 	{
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 		bool result;
 
 		try
@@ -220,7 +220,7 @@ class FirewallRules
 
 			prefixToMatch = StringLookup.ln("", 2);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -229,7 +229,7 @@ class FirewallRules
 				{
 					if (rule.Name.ToLower().StartsWith(prefixToMatch.ToLower()) &&
 						rule.Profiles == (int)firewallProfiles &&
-						rule.Protocol == (int)dnsmatchProtocol)
+						rule.Protocol == (int)protocolType)
 					{
 						pol.Rules.Remove(rule.Name);
 					}
