@@ -126,7 +126,6 @@ class FirewallRules
 	{
 		NetFwTypeLib.INetFwPolicy2 pol;
 		string ruleName;
-		bool result;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
 		ProtocolType protocolType;
 
@@ -156,14 +155,13 @@ class FirewallRules
 					DeveloperLog.LogError(StringLookup.ln("", 2) + ex.Message + StringLookup.ln("", 7) + ex.StackTrace);
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 0) + ex.Message + StringLookup.ln("", 4) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal static bool RemoveStaleRules()
@@ -171,7 +169,6 @@ class FirewallRules
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
 		ProtocolType protocolType;
-		bool result;
 
 		try
 		{
@@ -197,14 +194,13 @@ class FirewallRules
 				{
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 8) + ex.Message + StringLookup.ln("", 5) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal static bool RemovePrefixedRules()
@@ -212,7 +208,6 @@ class FirewallRules
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
 		ProtocolType protocolType;
-		bool result;
 
 		try
 		{
@@ -238,14 +233,13 @@ class FirewallRules
 				{
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 4) + ex.Message + StringLookup.ln("", 5) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal enum ProtocolType
