@@ -244,12 +244,9 @@ class FirewallRules
 
 	internal enum ProtocolType
 	{
-		Tcp
-		= 6,
-		Udp
-		= 17,
-		Any
-		= 256
+		Tcp = 6,
+		Udp = 17,
+		Any = 256
 	}
 }
 
