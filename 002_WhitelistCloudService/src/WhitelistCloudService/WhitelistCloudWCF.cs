@@ -41,13 +41,13 @@ namespace WhitelistCloudService
             if (string.IsNullOrEmpty(SettingString))
                 return false;
 
-            string[] bo = SettingString.Split('|');
+            string[] settings = SettingString.Split('|');
 
-            if (bo.Length > 0)
-                WhitelistPolicy.IsEnabled = Convert.ToBoolean(bo[0]);
+            if (settings.Length > 0)
+                WhitelistPolicy.IsEnabled = Convert.ToBoolean(settings[0]);
 
-            if (bo.Length > 1)
-                WhitelistPolicy.LastBlockedPath = bo[1];
+            if (settings.Length > 1)
+                WhitelistPolicy.LastBlockedPath = settings[1];
 
             return true;
         }
@@ -145,10 +145,10 @@ namespace WhitelistCloudService
             switch (ScanType)
             {
                 case 1:
-                    Task1();
+                    ScanRunningProcesses();
                     break;
                 case 2:
-                    Task2();
+                    ScanSearchRoots();
                     break;
                 default:
                     break;
@@ -158,14 +158,14 @@ namespace WhitelistCloudService
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
-        private void Task1()
+        private void ScanRunningProcesses()
         {
-            Process[] localByName = Process.GetProcesses();
+            Process[] processes = Process.GetProcesses();
 
             //loop through all processes, regardless of anything
-            for (int i = 0; i < localByName.Length; i++)
+            for (int i = 0; i < processes.Length; i++)
             {
-                var process = localByName[i];
+                var process = processes[i];
                 EvaluateProcess(() => process.ProcessName, () => GetExecutablePath(process), process.Id);
             }
 
@@ -266,7 +266,7 @@ namespace WhitelistCloudService
             }
         }
 
-        private void Task2()
+        private void ScanSearchRoots()
         {
             string[] searchDirectories = WhitelistPolicy.SearchRoots;
 
@@ -539,7 +539,7 @@ namespace WhitelistCloudService
             return path;
         }
 
-        private bool IsFileInUse(string file)
+        private bool FilePathHasInvalidChars(string file)
         {
             if (string.IsNullOrEmpty(file))
                 return false;
@@ -650,7 +650,7 @@ namespace WhitelistCloudService
 
             try
             {
-                if (IsFileInUse(processPath))
+                if (FilePathHasInvalidChars(processPath))
                     return string.Empty;
 
                 if (processPath.Length < 1)
@@ -791,8 +791,8 @@ namespace WhitelistCloudService
             {
                 PermissionSet permSet = new PermissionSet(PermissionState.None);
 
-                FileIOPermission writePermission = new FileIOPermission(FileIOPermissionAccess.Read, filePath);
-                permSet.AddPermission(writePermission);
+                FileIOPermission readPermission = new FileIOPermission(FileIOPermissionAccess.Read, filePath);
+                permSet.AddPermission(readPermission);
 
                 if (permSet.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet))
                 {
@@ -855,7 +855,7 @@ namespace WhitelistCloudService
             return returnValue;
         }
 
-        private bool HasAuthenticationEnabled()
+        private bool IsInternetConnected()
         {
             int connVal = 0;
 
@@ -870,7 +870,7 @@ namespace WhitelistCloudService
             {
                 bool serverExists = false;
 
-                if (HasAuthenticationEnabled())
+                if (IsInternetConnected())
                 {
                     using (MyWebClient client = new MyWebClient(timeout))
                     {
