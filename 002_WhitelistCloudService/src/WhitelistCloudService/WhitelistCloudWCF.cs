@@ -214,8 +214,7 @@ namespace WhitelistCloudService
 
                 foreach (var item in WhitelistPolicy.Storage.GetAllWhitelistItems().ToList())
                 {
-                    string p = processName ?? "";
-                    if (p == (item.FileName ?? ""))
+                    if ((processName ?? "") == (item.FileName ?? ""))
                     {
                         if ((processPath ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
                         {
@@ -256,7 +255,7 @@ namespace WhitelistCloudService
                     finally
                     {
                         if (item != null)
-                            ((IDisposable)item).Dispose();
+                            item.Dispose();
                     }
                 }
             }
@@ -307,7 +306,7 @@ namespace WhitelistCloudService
                                     finally
                                     {
                                         if (item != null)
-                                            ((IDisposable)item).Dispose();
+                                            item.Dispose();
                                     }
                                 }
                             }
@@ -644,7 +643,6 @@ namespace WhitelistCloudService
             string returnValue = string.Empty;
             string publickey, publisher;
             bool valid;
-            string versionResult = string.Empty;
 
             X509Certificate cert = null;
 
@@ -727,18 +725,14 @@ namespace WhitelistCloudService
                         }
                     }
                 }
-
-                versionResult = returnValue;
             }
             catch (Exception exp)
             {
                 if (cert != null)
                     DeveloperLog.LogError("Publisher information retrieval error with messag: " + exp.Message + " and stack: " + exp.StackTrace);
-
-                versionResult = returnValue;
             }
 
-            return versionResult;
+            return returnValue;
         }
 
         private static int GetSmartscreenResult(string publisher)
