@@ -19,12 +19,12 @@ namespace WhitelistCloudService
         {
           using (FileStream input = File.OpenRead(processPath))
           {
-            using (SHA256 sha1 = SHA256.Create())
+            using (SHA256 sha256 = SHA256.Create())
             {
-              string str = BitConverter.ToString(sha1.ComputeHash((Stream) new BufferedStream((Stream) input))).Replace(StringLookup.ln("", 6), "").ToLower() ?? "";
-              if (string.IsNullOrEmpty(str))
+              string hash = BitConverter.ToString(sha256.ComputeHash(new BufferedStream(input))).Replace(StringLookup.ln("", 6), "").ToLower() ?? "";
+              if (string.IsNullOrEmpty(hash))
                 DeveloperLog.LogError(StringLookup.ln("", 7) + processPath);
-              return str.ToLower();
+              return hash.ToLower();
             }
           }
         }
