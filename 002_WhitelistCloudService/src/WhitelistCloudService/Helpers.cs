@@ -256,7 +256,7 @@ namespace WhitelistCloudService
 	{
 		// The whitelist table, as the client's WhitelistStorage names its columns: both open the same file.
 		public const string ItemTableName = "Whitelist";
-		public const string ItemTableFalsePositiveColumn = "CreationTime";
+		public const string ItemTableCreationTimeColumn = "CreationTime";
 		public const string ItemTableValidColumn = "FileValidStatus";
 		public const string ItemTableTrustedColumn = "FileTrustedStatus";
 		public const string ItemTableSafeFileColumn = "FileSafeStatus";

@@ -27,7 +27,7 @@ namespace WhitelistCloudService
             Storage.ItemTableManualVerdictDateColumn, 
             Storage.ItemTableFileSizeColumn,
             Storage.ItemTableSmartScreenResultColumn,
-            Storage.ItemTableFalsePositiveColumn,
+            Storage.ItemTableCreationTimeColumn,
             Storage.ItemTableManualVerdictColumn,
             Storage.ItemTableValidColumn,
             Storage.ItemTableTrustedColumn,
@@ -133,13 +133,13 @@ namespace WhitelistCloudService
                         string.Format(CultureInfo.InvariantCulture, @"REPLACE INTO {0} ({1}, {2}, {3}, {4}, {5}, {6}, {7}, {8}, {9}, {10}, {11}, {12}, {13}, {14}, {15}, {16}, {17}, {18}, {19}, {20}, {21}) VALUES (@{1}, @{2}, @{3}, @{4}, @{5}, @{6}, @{7}, @{8}, @{9}, @{10}, @{11}, @{12}, @{13}, @{14}, @{15}, @{16}, @{17}, @{18}, @{19}, @{20}, @{21})",
                                 Storage.ItemTableName,                       Storage.ItemTableFileHashColumn,                Storage.ItemTableFileNameColumn,                Storage.ItemTableFilePathColumn,
                                 Storage.ItemTablePublisherColumn,            Storage.ItemTableManualVerdictDateColumn,       Storage.ItemTableFileSizeColumn,                Storage.ItemTableSmartScreenResultColumn,       
-                                Storage.ItemTableFalsePositiveColumn,        Storage.ItemTableManualVerdictColumn,           Storage.ItemTableValidColumn,                   Storage.ItemTableTrustedColumn, 
+                                Storage.ItemTableCreationTimeColumn,         Storage.ItemTableManualVerdictColumn,           Storage.ItemTableValidColumn,                   Storage.ItemTableTrustedColumn, 
                                 Storage.ItemTableAlgorithm1ProbabilityColumn, Storage.ItemTableAlgorithm2ProbabilityColumn,  Storage.ItemTableAlgorithm3ProbabilityColumn,      Storage.ItemTableVoodooAiCompositeColumn, 
                                 Storage.ItemTableUserColumn,    Storage.ItemTableUserManuallyAllowedColumn,    Storage.ItemTableUserFalsePositiveColumn,    Storage.ItemTableMachineIdColumn, 
                                 Storage.ItemTableManualVerdictSafeFileColumn, Storage.ItemTableMalwareAnalystColumn);
 
 
-                        Storage.SetDateTimeTypeCommandParameters(command, Storage.ItemTableFalsePositiveColumn, DateTime.Now);
+                        Storage.SetDateTimeTypeCommandParameters(command, Storage.ItemTableCreationTimeColumn, DateTime.Now);
                         Storage.SetStringTypeCommandParameters(command, Storage.ItemTableFileHashColumn, item.FileHash);
                         Storage.SetStringTypeCommandParameters(command, Storage.ItemTableFileNameColumn, item.FileName);
                         Storage.SetStringTypeCommandParameters(command, Storage.ItemTableFilePathColumn, item.FilePath);
@@ -348,7 +348,7 @@ namespace WhitelistCloudService
                     table.Columns.Add(Storage.ItemTablePublisherColumn);
                     table.Columns.Add(Storage.ItemTableFileSizeColumn);
                     table.Columns.Add(Storage.ItemTableSmartScreenResultColumn);
-                    table.Columns.Add(Storage.ItemTableFalsePositiveColumn);
+                    table.Columns.Add(Storage.ItemTableCreationTimeColumn);
                     table.Columns.Add(Storage.ItemTableManualVerdictColumn);
                     table.Columns.Add(Storage.ItemTableValidColumn);
                     table.Columns.Add(Storage.ItemTableTrustedColumn);
