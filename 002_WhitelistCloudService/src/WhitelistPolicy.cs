@@ -13,7 +13,7 @@ internal static class WhitelistPolicy
   internal static string? RegistryCategory = WhitelistPolicy.GetOSVersion();
   internal static string SystemDriveRoot = Path.GetPathRoot(Environment.SystemDirectory).ToLower() + StringLookup.ln("", 8);
   internal static string CurrentUserName = Environment.UserName;
-  internal static bool IsInitialized = false;
+  internal static bool HasUserExited = false;
   internal static string StoragePath = AppPaths.GetStatusDirectory();
   internal static WhitelistStorage Storage = new WhitelistStorage(WhitelistPolicy.StoragePath);
   internal static long MaxFileSizeBytes = 524288000;

@@ -32,7 +32,7 @@ namespace WhitelistCloudService
         
         void IWhitelistCloud.UserExited(bool Exited)
         {
-            WhitelistPolicy.IsInitialized = Exited;
+            WhitelistPolicy.HasUserExited = Exited;
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
