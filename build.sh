@@ -6,13 +6,13 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 PROJECTS="
 001_WhitelistCloud/src/WhitelistCloudProxy.csproj
-002_WhitelistCloudService/src/WhitelistCloudService.csproj
+WhitelistCloudService/src/WhitelistCloudService.csproj
 stubs/ServiceProcess/ServiceProcess.csproj
 001_WhitelistCloud/src/App.vbproj
 "
 TESTS="
-002_WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
-002_WhitelistCloudService/tests/VBTests/VBTests.vbproj
+WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
+WhitelistCloudService/tests/VBTests/VBTests.vbproj
 001_WhitelistCloud/tests/ClientTests/ClientTests.vbproj
 "
 for p in $PROJECTS $TESTS; do
