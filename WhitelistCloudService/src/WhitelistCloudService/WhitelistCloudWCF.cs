@@ -32,7 +32,7 @@ namespace WhitelistCloudService
         
         void IWhitelistCloud.UserExited(bool Exited)
         {
-            WhitelistPolicy.IsInitialized = Exited;
+            WhitelistPolicy.HasUserExited = Exited;
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
@@ -41,13 +41,13 @@ namespace WhitelistCloudService
             if (string.IsNullOrEmpty(SettingString))
                 return false;
 
-            string[] bo = SettingString.Split('|');
+            string[] settings = SettingString.Split('|');
 
-            if (bo.Length > 0)
-                WhitelistPolicy.IsEnabled = Convert.ToBoolean(bo[0]);
+            if (settings.Length > 0)
+                WhitelistPolicy.IsEnabled = Convert.ToBoolean(settings[0]);
 
-            if (bo.Length > 1)
-                WhitelistPolicy.LastBlockedPath = bo[1];
+            if (settings.Length > 1)
+                WhitelistPolicy.LastBlockedPath = settings[1];
 
             return true;
         }
@@ -97,14 +97,14 @@ namespace WhitelistCloudService
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
         bool IWhitelistCloud.CheckAddFirewallRule(string processPath)
         {
-            return FirewallRules.AddFirewallRule(processPath, 2);
+            return FirewallRules.AddFirewallRule(processPath, AgentSettings.FirewallModeOutbound);
             
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
         bool IWhitelistCloud.CheckRemoveFirewallRule(string processPath)
         {
-            return FirewallRules.AddFirewallRule(processPath);
+            return FirewallRules.CheckRemoveFirewallRule(processPath);
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
@@ -145,10 +145,10 @@ namespace WhitelistCloudService
             switch (ScanType)
             {
                 case 1:
-                    Task1();
+                    ScanRunningProcesses();
                     break;
                 case 2:
-                    Task2();
+                    ScanSearchRoots();
                     break;
                 default:
                     break;
@@ -158,21 +158,21 @@ namespace WhitelistCloudService
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
-        private void Task1()
+        private void ScanRunningProcesses()
         {
-            Process[] localByName = Process.GetProcesses();
+            Process[] processes = Process.GetProcesses();
 
             //loop through all processes, regardless of anything
-            for (int i = 0; i < localByName.Length; i++)
+            for (int i = 0; i < processes.Length; i++)
             {
-                var process = localByName[i];
+                var process = processes[i];
                 EvaluateProcess(() => process.ProcessName, () => GetExecutablePath(process), process.Id);
             }
 
             //whitelist cleanup option
             CleanupWhitelist();
 
-            FirewallRules.AddFirewallRule();
+            FirewallRules.CleanupFirewallRules();
         }
 
         /// <summary>Evaluates one process as Scan(1) does each running one: blocks it when it is not whitelisted and the cloud finds it unsafe.</summary>
@@ -214,8 +214,7 @@ namespace WhitelistCloudService
 
                 foreach (var item in WhitelistPolicy.Storage.GetAllWhitelistItems().ToList())
                 {
-                    string p = processName ?? "";
-                    if (p == (item.FileName ?? ""))
+                    if ((processName ?? "") == (item.FileName ?? ""))
                     {
                         if ((processPath ?? "") == (item.FilePath ?? "") && (fileHash ?? "") == (item.FileHash ?? ""))
                         {
@@ -250,13 +249,13 @@ namespace WhitelistCloudService
                         {
                             bool safeFile = ValidateWhitelistItem(item);
                             if (WhitelistPolicy.IsEnabled && safeFile == false)
-                                FirewallRules.AddFirewallRule(item.FilePath, 2);
+                                FirewallRules.AddFirewallRule(item.FilePath, AgentSettings.FirewallModeOutbound);
                         }
                     }
                     finally
                     {
                         if (item != null)
-                            ((IDisposable)item).Dispose();
+                            item.Dispose();
                     }
                 }
             }
@@ -266,7 +265,7 @@ namespace WhitelistCloudService
             }
         }
 
-        private void Task2()
+        private void ScanSearchRoots()
         {
             string[] searchDirectories = WhitelistPolicy.SearchRoots;
 
@@ -301,13 +300,13 @@ namespace WhitelistCloudService
                                             DeveloperLog.LogInfo(file + " was cloud checked with result: " + safeFile.ToString());
 
                                             if (WhitelistPolicy.IsEnabled && safeFile == false)
-                                                FirewallRules.AddFirewallRule(item.FilePath, 2);
+                                                FirewallRules.AddFirewallRule(item.FilePath, AgentSettings.FirewallModeOutbound);
                                         }
                                     }
                                     finally
                                     {
                                         if (item != null)
-                                            ((IDisposable)item).Dispose();
+                                            item.Dispose();
                                     }
                                 }
                             }
@@ -356,7 +355,7 @@ namespace WhitelistCloudService
 
                                         if (!File.Exists(whitelistItem.FilePath) || result.SafeFile == Convert.ToInt32(true))
                                         {
-                                            FirewallRules.AddFirewallRule(whitelistItem.FilePath);
+                                            FirewallRules.CheckRemoveFirewallRule(whitelistItem.FilePath);
                                         }
 
                                         returnValue = Convert.ToBoolean(result.SafeFile);
@@ -381,7 +380,7 @@ namespace WhitelistCloudService
 
                         if (!File.Exists(whitelistItem.FilePath) || item.SafeFile == Convert.ToInt32(true))
                         {
-                            FirewallRules.AddFirewallRule(whitelistItem.FilePath);
+                            FirewallRules.CheckRemoveFirewallRule(whitelistItem.FilePath);
                         }
 
                         returnValue = Convert.ToBoolean(item.SafeFile);
@@ -438,9 +437,9 @@ namespace WhitelistCloudService
 
             try
             {
-                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.ProbeText))
+                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.DatabaseConnectionString))
                 {
-                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.ConfigLabel + " WHERE FileHash = @FileHash AND FileSize = @FileSize", conn))
+                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.WhitelistTableName + " WHERE FileHash = @FileHash AND FileSize = @FileSize", conn))
                     {
                         sqlCmd.Connection = conn;
 
@@ -539,7 +538,7 @@ namespace WhitelistCloudService
             return path;
         }
 
-        private bool IsFileInUse(string file)
+        private bool FilePathHasInvalidChars(string file)
         {
             if (string.IsNullOrEmpty(file))
                 return false;
@@ -644,13 +643,12 @@ namespace WhitelistCloudService
             string returnValue = string.Empty;
             string publickey, publisher;
             bool valid;
-            string versionResult = string.Empty;
 
             X509Certificate cert = null;
 
             try
             {
-                if (IsFileInUse(processPath))
+                if (FilePathHasInvalidChars(processPath))
                     return string.Empty;
 
                 if (processPath.Length < 1)
@@ -727,18 +725,14 @@ namespace WhitelistCloudService
                         }
                     }
                 }
-
-                versionResult = returnValue;
             }
             catch (Exception exp)
             {
                 if (cert != null)
                     DeveloperLog.LogError("Publisher information retrieval error with messag: " + exp.Message + " and stack: " + exp.StackTrace);
-
-                versionResult = returnValue;
             }
 
-            return versionResult;
+            return returnValue;
         }
 
         private static int GetSmartscreenResult(string publisher)
@@ -749,9 +743,9 @@ namespace WhitelistCloudService
             {
                 int smartScreenBehavior = 0;
 
-                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.ProbeText))
+                using (SqlConnection conn = new SqlConnection(WhitelistPolicy.DatabaseConnectionString))
                 {
-                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.EnvironmentKey + " WHERE Name = @Name AND Mode = @Mode", conn))
+                    using (SqlCommand sqlCmd = new SqlCommand("SELECT * FROM " + WhitelistPolicy.SmartScreenTableName + " WHERE Name = @Name AND Mode = @Mode", conn))
                     {
                         sqlCmd.Connection = conn;
 
@@ -791,8 +785,8 @@ namespace WhitelistCloudService
             {
                 PermissionSet permSet = new PermissionSet(PermissionState.None);
 
-                FileIOPermission writePermission = new FileIOPermission(FileIOPermissionAccess.Read, filePath);
-                permSet.AddPermission(writePermission);
+                FileIOPermission readPermission = new FileIOPermission(FileIOPermissionAccess.Read, filePath);
+                permSet.AddPermission(readPermission);
 
                 if (permSet.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet))
                 {
@@ -820,7 +814,7 @@ namespace WhitelistCloudService
 
         private bool IsValidWindowsSystemFile(string filePath)
         {
-            int _value;
+            ProcessHelper.Native.VerifyResult verifyResult;
             bool returnValue;
 
             try
@@ -830,9 +824,9 @@ namespace WhitelistCloudService
                     HasReadPermissionOnFile(filePath) &&                         //check for NTFS ACL to read the file
                     filePath.ToLower().StartsWith(WhitelistPolicy.SystemDriveRoot))  //check to see if windows folder is part of filepath
                 {
-                    _value = (int)ProcessHelper.Native.Cryptography.VerifyFile(filePath);   // Verify the file - if invalid proceed to return default value
+                    verifyResult = ProcessHelper.Native.Cryptography.VerifyFile(filePath);   // Verify the file - if invalid proceed to return default value
                     
-                    if (_value == 2 || _value == 6)
+                    if (verifyResult == ProcessHelper.Native.VerifyResult.Trusted || verifyResult == ProcessHelper.Native.VerifyResult.SecuritySettings)
                     {
                         returnValue = true;
                     }
@@ -855,7 +849,7 @@ namespace WhitelistCloudService
             return returnValue;
         }
 
-        private bool HasAuthenticationEnabled()
+        private bool IsInternetConnected()
         {
             int connVal = 0;
 
@@ -870,7 +864,7 @@ namespace WhitelistCloudService
             {
                 bool serverExists = false;
 
-                if (HasAuthenticationEnabled())
+                if (IsInternetConnected())
                 {
                     using (MyWebClient client = new MyWebClient(timeout))
                     {
@@ -884,7 +878,7 @@ namespace WhitelistCloudService
                     {
                         using (MyWebClient client = new MyWebClient(timeout))
                         {
-                            using (client.OpenRead(WhitelistPolicy.DefaultLabel))
+                            using (client.OpenRead(WhitelistPolicy.CloudUrl))
                             {
                                 serverExists = true;
                             }

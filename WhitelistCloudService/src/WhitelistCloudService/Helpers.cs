@@ -17,20 +17,20 @@ using System.Management;
 
 class FirewallRules
 {
-	// The service's calls, done by Firewall.vb: with a direction, block the program that way; without one, take its
-	// block rules away (a safe or gone file); with no program, drop the rules of programs that are gone.
+	// The service's calls, done by Firewall.vb: block the program the given way, take its block rules away (a safe or
+	// gone file), drop the rules of programs that are gone.
 	internal static bool AddFirewallRule(string applicationPath, int direction)
 	{
 		AgentSettings.FirewallMode = direction;
 		return Firewall.CheckAddFirewallRule(applicationPath);
 	}
 
-	internal static bool AddFirewallRule(string applicationPath)
+	internal static bool CheckRemoveFirewallRule(string applicationPath)
 	{
 		return Firewall.CheckRemoveFirewallRule(applicationPath);
 	}
 
-	internal static bool AddFirewallRule()
+	internal static bool CleanupFirewallRules()
 	{
 		return Firewall.CleanupFirewallRules();
 	}
@@ -45,7 +45,7 @@ class FirewallRules
 		NetFwTypeLib.INetFwPolicy2 pol;
 		string ruleName;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -60,7 +60,7 @@ class FirewallRules
 
 			ruleName = StringLookup.ln("", 5) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -70,7 +70,7 @@ class FirewallRules
 					if (!string.IsNullOrEmpty(rule.ApplicationName) &&
 							string.Compare(applicationPath, rule.ApplicationName, StringComparison.InvariantCultureIgnoreCase) == 0 &&
 							rule.Profiles == (int)firewallProfiles &&
-							rule.Protocol == (int)dnsmatchProtocol)
+							rule.Protocol == (int)protocolType)
 					{
 						return true;
 					}
@@ -81,36 +81,36 @@ class FirewallRules
 				}
 			}
 
-			if (direction == 1 || direction == 3)
+			if (direction == AgentSettings.FirewallModeInbound || direction == AgentSettings.FirewallModeBoth)
 			{
-				NetFwTypeLib.INetFwRule hanInboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
+				NetFwTypeLib.INetFwRule inboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 8));
 
-				hanInboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN;
-				hanInboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
-				hanInboundRule.Name = ruleName;
-				hanInboundRule.ApplicationName = applicationPath;
-				hanInboundRule.Profiles = (int)firewallProfiles;
-				hanInboundRule.Protocol = (int)dnsmatchProtocol;
-				hanInboundRule.Enabled = true;
-				hanInboundRule.InterfaceTypes = StringLookup.ln("", 2);
+				inboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_IN;
+				inboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
+				inboundRule.Name = ruleName;
+				inboundRule.ApplicationName = applicationPath;
+				inboundRule.Profiles = (int)firewallProfiles;
+				inboundRule.Protocol = (int)protocolType;
+				inboundRule.Enabled = true;
+				inboundRule.InterfaceTypes = StringLookup.ln("", 2);
 
-				pol.Rules.Add(hanInboundRule);
+				pol.Rules.Add(inboundRule);
 			}
 
-			if (direction == 2 || direction == 3)
+			if (direction == AgentSettings.FirewallModeOutbound || direction == AgentSettings.FirewallModeBoth)
 			{
-				NetFwTypeLib.INetFwRule hanOutboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
+				NetFwTypeLib.INetFwRule outboundRule = (NetFwTypeLib.INetFwRule)Microsoft.VisualBasic.Interaction.CreateObject(StringLookup.ln("", 6));
 
-				hanOutboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT;
-				hanOutboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
-				hanOutboundRule.Name = ruleName;
-				hanOutboundRule.ApplicationName = applicationPath;
-				hanOutboundRule.Profiles = (int)firewallProfiles;
-				hanOutboundRule.Protocol = (int)dnsmatchProtocol;
-				hanOutboundRule.Enabled = true;
-				hanOutboundRule.InterfaceTypes = StringLookup.ln("", 1);
+				outboundRule.Direction = NetFwTypeLib.NET_FW_RULE_DIRECTION_.NET_FW_RULE_DIR_OUT;
+				outboundRule.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK;
+				outboundRule.Name = ruleName;
+				outboundRule.ApplicationName = applicationPath;
+				outboundRule.Profiles = (int)firewallProfiles;
+				outboundRule.Protocol = (int)protocolType;
+				outboundRule.Enabled = true;
+				outboundRule.InterfaceTypes = StringLookup.ln("", 1);
 
-				pol.Rules.Add(hanOutboundRule);
+				pol.Rules.Add(outboundRule);
 			}
 
 			return true;
@@ -126,9 +126,8 @@ class FirewallRules
 	{
 		NetFwTypeLib.INetFwPolicy2 pol;
 		string ruleName;
-		bool result;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -136,7 +135,7 @@ class FirewallRules
 
 			ruleName = StringLookup.ln("", 4) + applicationPath;
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -146,7 +145,7 @@ class FirewallRules
 					if (!string.IsNullOrEmpty(rule.ApplicationName) &&
 							string.Compare(applicationPath, rule.ApplicationName, StringComparison.InvariantCultureIgnoreCase) == 0 &&
 							rule.Profiles == (int)firewallProfiles &&
-							rule.Protocol == (int)dnsmatchProtocol)
+							rule.Protocol == (int)protocolType)
 					{
 						pol.Rules.Remove(ruleName);
 					}
@@ -156,22 +155,20 @@ class FirewallRules
 					DeveloperLog.LogError(StringLookup.ln("", 2) + ex.Message + StringLookup.ln("", 7) + ex.StackTrace);
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 0) + ex.Message + StringLookup.ln("", 4) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal static bool RemoveStaleRules()
 	{
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
-		bool result;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -179,7 +176,7 @@ class FirewallRules
 
 			prefixToMatch = StringLookup.ln("", 8);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
 			{
@@ -187,7 +184,7 @@ class FirewallRules
 				{
 					if (rule.Name.ToLower().StartsWith(prefixToMatch.ToLower()) &&
 						rule.Profiles == (int)firewallProfiles &&
-						rule.Protocol == (int)dnsmatchProtocol &&
+						rule.Protocol == (int)protocolType &&
 						!File.Exists(rule.Name.Replace(prefixToMatch, null)))
 					{
 						pol.Rules.Remove(rule.Name);
@@ -197,22 +194,20 @@ class FirewallRules
 				{
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 8) + ex.Message + StringLookup.ln("", 5) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal static bool RemovePrefixedRules()
 	{
 		string prefixToMatch;
 		NetFwTypeLib.NET_FW_PROFILE_TYPE2_ firewallProfiles;
-		ProtocolType dnsmatchProtocol;
-		bool result;
+		ProtocolType protocolType;
 
 		try
 		{
@@ -220,7 +215,7 @@ class FirewallRules
 
 			prefixToMatch = StringLookup.ln("", 2);
 			firewallProfiles = NetFwTypeLib.NET_FW_PROFILE_TYPE2_.NET_FW_PROFILE2_ALL;
-			dnsmatchProtocol = ProtocolType.Any;
+			protocolType = ProtocolType.Any;
 
 
 			foreach (NetFwTypeLib.INetFwRule rule in pol.Rules)
@@ -229,7 +224,7 @@ class FirewallRules
 				{
 					if (rule.Name.ToLower().StartsWith(prefixToMatch.ToLower()) &&
 						rule.Profiles == (int)firewallProfiles &&
-						rule.Protocol == (int)dnsmatchProtocol)
+						rule.Protocol == (int)protocolType)
 					{
 						pol.Rules.Remove(rule.Name);
 					}
@@ -238,24 +233,20 @@ class FirewallRules
 				{
 				}
 			}
-			result = true;
+			return true;
 		}
 		catch (Exception ex)
 		{
 			DeveloperLog.LogError(StringLookup.ln("", 4) + ex.Message + StringLookup.ln("", 5) + ex.StackTrace);
 			return false;
 		}
-		return result;
 	}
 
 	internal enum ProtocolType
 	{
-		Tcp
-		= 6,
-		Udp
-		= 17,
-		Any
-		= 256
+		Tcp = 6,
+		Udp = 17,
+		Any = 256
 	}
 }
 
@@ -265,7 +256,7 @@ namespace WhitelistCloudService
 	{
 		// The whitelist table, as the client's WhitelistStorage names its columns: both open the same file.
 		public const string ItemTableName = "Whitelist";
-		public const string ItemTableFalsePositiveColumn = "CreationTime";
+		public const string ItemTableCreationTimeColumn = "CreationTime";
 		public const string ItemTableValidColumn = "FileValidStatus";
 		public const string ItemTableTrustedColumn = "FileTrustedStatus";
 		public const string ItemTableSafeFileColumn = "FileSafeStatus";
