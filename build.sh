@@ -5,15 +5,15 @@ set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 PROJECTS="
-001_WhitelistCloud/src/WhitelistCloudProxy.csproj
+WhitelistCloud/src/WhitelistCloudProxy.csproj
 WhitelistCloudService/src/WhitelistCloudService.csproj
 stubs/ServiceProcess/ServiceProcess.csproj
-001_WhitelistCloud/src/App.vbproj
+WhitelistCloud/src/App.vbproj
 "
 TESTS="
 WhitelistCloudService/tests/ServiceTests/ServiceTests.csproj
 WhitelistCloudService/tests/VBTests/VBTests.vbproj
-001_WhitelistCloud/tests/ClientTests/ClientTests.vbproj
+WhitelistCloud/tests/ClientTests/ClientTests.vbproj
 "
 for p in $PROJECTS $TESTS; do
   dotnet build "$p" -c Release -nologo -v:q -clp:ErrorsOnly
@@ -23,7 +23,7 @@ status=0
 for t in $TESTS; do
   dll="$(dirname "$t")/bin/Release/$(basename "$t" | sed 's/\.[a-z]*proj$//').dll"
   display=""  # the client's window needs an X display
-  case "$t" in 001_WhitelistCloud/*) display="xvfb-run -a" ;; esac
+  case "$t" in WhitelistCloud/*) display="xvfb-run -a" ;; esac
   $display mono "$RUNNER" "$dll" -noshadow -parallel none || status=1
 done
 exit $status
