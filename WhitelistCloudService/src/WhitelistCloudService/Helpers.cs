@@ -17,22 +17,11 @@ using System.Management;
 
 class FirewallRules
 {
-	// The service's calls, done by Firewall.vb: block the program the given way, take its block rules away (a safe or
-	// gone file), drop the rules of programs that are gone.
+	// The service's calls, done by Firewall.vb: block the program the given way, drop every rule.
 	internal static bool AddFirewallRule(string applicationPath, int direction)
 	{
 		AgentSettings.FirewallMode = direction;
 		return Firewall.CheckAddFirewallRule(applicationPath);
-	}
-
-	internal static bool CheckRemoveFirewallRule(string applicationPath)
-	{
-		return Firewall.CheckRemoveFirewallRule(applicationPath);
-	}
-
-	internal static bool CleanupFirewallRules()
-	{
-		return Firewall.CleanupFirewallRules();
 	}
 
 	internal static bool RemoveAllRules()

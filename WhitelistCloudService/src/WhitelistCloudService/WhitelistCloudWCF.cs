@@ -104,7 +104,7 @@ namespace WhitelistCloudService
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
         bool IWhitelistCloud.CheckRemoveFirewallRule(string processPath)
         {
-            return FirewallRules.CheckRemoveFirewallRule(processPath);
+            return Firewall.CheckRemoveFirewallRule(processPath);
         }
 
         [EnvironmentPermission(SecurityAction.Demand, Unrestricted = true)]
@@ -172,7 +172,7 @@ namespace WhitelistCloudService
             //whitelist cleanup option
             CleanupWhitelist();
 
-            FirewallRules.CleanupFirewallRules();
+            Firewall.CleanupFirewallRules();
         }
 
         /// <summary>Evaluates one process as Scan(1) does each running one: blocks it when it is not whitelisted and the cloud finds it unsafe.</summary>
@@ -355,7 +355,7 @@ namespace WhitelistCloudService
 
                                         if (!File.Exists(whitelistItem.FilePath) || result.SafeFile == Convert.ToInt32(true))
                                         {
-                                            FirewallRules.CheckRemoveFirewallRule(whitelistItem.FilePath);
+                                            Firewall.CheckRemoveFirewallRule(whitelistItem.FilePath);
                                         }
 
                                         returnValue = Convert.ToBoolean(result.SafeFile);
@@ -380,7 +380,7 @@ namespace WhitelistCloudService
 
                         if (!File.Exists(whitelistItem.FilePath) || item.SafeFile == Convert.ToInt32(true))
                         {
-                            FirewallRules.CheckRemoveFirewallRule(whitelistItem.FilePath);
+                            Firewall.CheckRemoveFirewallRule(whitelistItem.FilePath);
                         }
 
                         returnValue = Convert.ToBoolean(item.SafeFile);
